@@ -1,0 +1,13 @@
+using System.Runtime.InteropServices;
+
+namespace BankingApiLibrary.Models
+{
+    [ClassInterface(ClassInterfaceType.AutoDual)]
+    public class RegisterModel
+    {
+        public string CORPID { get; set; }
+        public string USERID { get; set; }
+        public string URN { get; set; }
+        public string ALIASID { get; set; }
+    }
+}
