@@ -1,0 +1,22 @@
+' The start of the accounting program's parts: a verb and its arguments pick
+' what the accounting program would do; what comes back is printed.
+Module Program
+    Function Main(args As String()) As Integer
+        If args.Length = 0 Then
+            Console.WriteLine("usage: Start <verb> [arguments]  (see README)")
+            Return 1
+        End If
+        Dim rest = args.Skip(1).ToArray()
+        Try
+            Select Case args(0).ToLowerInvariant()
+                Case Else
+                    Console.WriteLine("unknown verb: " & args(0))
+                    Return 1
+            End Select
+        Catch ex As Exception
+            Console.WriteLine("error: " & ex.Message)
+            Return 2
+        End Try
+        Return 0
+    End Function
+End Module
