@@ -285,23 +285,23 @@ namespace ExportJSON
     public class Itm_Det
     {
         private float _samt;
-        private int _csamt;
-        private int _rt;
+        private float _csamt;
+        private float _rt;
         private float _txval;
         private float _camt;
-        private int _iamt;
+        private float _iamt;
 
         public float samt
         {
             get { return _samt; }
             set { _samt = value; }
         }
-        public int csamt
+        public float csamt
         {
             get { return _csamt; }
             set { _csamt = value; }
         }
-        public int rt
+        public float rt
         {
             get { return _rt; }
             set { _rt = value; }
@@ -316,7 +316,7 @@ namespace ExportJSON
             get { return _camt; }
             set { _camt = value; }
         }
-        public int iamt
+        public float iamt
         {
             get { return _iamt; }
             set { _iamt = value; }

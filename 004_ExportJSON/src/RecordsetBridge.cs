@@ -265,9 +265,9 @@ namespace ExportJSON
                 rs.MoveNext();
             }
 
-            // With adFilterAffectedRecords set, only added, modified and deleted records are
+            // With adFilterPendingRecords set, only added, modified and deleted records are
             // visited, so each pending change is imported once, carrying its row state.
-            rs.Filter = FilterGroupEnum.adFilterAffectedRecords;
+            rs.Filter = FilterGroupEnum.adFilterPendingRecords;
 
             if (!rs.EOF)
                 rs.MoveFirst();
