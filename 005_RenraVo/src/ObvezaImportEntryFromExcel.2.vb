@@ -179,7 +179,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                     ' The setting dialogs get only the first letter of the enum name.
                     ' PurchaseInvoice, PurchaseReturn and PurchaseOrder all give "P", and the
                     ' Sales types all give "S".
-                    _objWebImportSet.ImpType = Left(_ImpType.ToString, 1)
+                    _objWebImportSet.ImpType = Strings.Left(_ImpType.ToString, 1)
                     If _objWebImportSet.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         ' Lists named settings only: Col99 must start with 'IMPWEBSET' (9
                         ' characters), be longer than that and have Col95 = 0. So "IMPWEBSET1" is
@@ -193,7 +193,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                     _objObvezaXLImpSet.FirmConStr = _ConnectionStringFirm
                     _objObvezaXLImpSet.YearConStr = _ConnectionStringYear
                     _objObvezaXLImpSet.DBProvider = "System.Data.OleDb"
-                    _objObvezaXLImpSet.ImpType = Left(_ImpType.ToString, 1)
+                    _objObvezaXLImpSet.ImpType = Strings.Left(_ImpType.ToString, 1)
 
                     If _objObvezaXLImpSet.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         ' Same rule for Excel settings, with the 8-character prefix 'IMPXLSET'.
@@ -208,7 +208,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                     _objWebImportSet.FirmConStr = _ConnectionStringFirm
                     _objWebImportSet.YearConStr = _ConnectionStringYear
                     _objWebImportSet.DBProvider = "System.Data.OleDb"
-                    _objWebImportSet.ImpType = Left(_ImpType.ToString, 1)
+                    _objWebImportSet.ImpType = Strings.Left(_ImpType.ToString, 1)
                     If _objWebImportSet.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         TxtListSetting.ListDataSource = _dbHelperFirm.ExecuteDataTable("Select Distinct Col99, Col97 From WaM28 Where Left( Col99,9 ) = 'IMPWEBSET' And Col95 = 0 And Len( Col99 ) > 9")
                         sender.ListDataSource = TxtListSetting.ListDataSource
@@ -219,7 +219,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                     _objObvezaXLImpSet.FirmConStr = _ConnectionStringFirm
                     _objObvezaXLImpSet.YearConStr = _ConnectionStringYear
                     _objObvezaXLImpSet.DBProvider = "System.Data.OleDb"
-                    _objObvezaXLImpSet.ImpType = Left(_ImpType.ToString, 1)
+                    _objObvezaXLImpSet.ImpType = Strings.Left(_ImpType.ToString, 1)
                     If _objObvezaXLImpSet.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         TxtListSetting.ListDataSource = _dbHelperFirm.ExecuteDataTable("Select Distinct Col99, Col97 From WaM28 Where Left( Col99,8 ) = 'IMPXLSET' And Col95 = 0 And Len( Col99 ) > 8")
                         sender.ListDataSource = TxtListSetting.ListDataSource
@@ -333,7 +333,7 @@ Partial Public Class ObvezaImportEntryFromExcel
 
             TxtListSetting.ListFormatString = "Code|< Setting Name              "
             Dim _VouTypeShortCode As String
-            _VouTypeShortCode = Left(_ImpType.ToString, 1)
+            _VouTypeShortCode = Strings.Left(_ImpType.ToString, 1)
 
             ' Bill types are filtered by the same one-letter code, and one table feeds both the
             ' local and central pickers.

@@ -66,7 +66,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         dbParam.Add(New DBParameter("@Col1", 1))
         ' @Col25 gets the full amount in words and @Col25S gets it cut to its first 255
         ' characters.
-        dbParam.Add(New DBParameter("@Col25S", Left(sNumWord, 255)))
+        dbParam.Add(New DBParameter("@Col25S", Strings.Left(sNumWord, 255)))
         dbParam.Add(New DBParameter("@Col1F", _FirmNumber))
         dbParam.Add(New DBParameter("@ColQtyTot", 0))
         dbParam.Add(New DBParameter("@ColUserCode", "USR1"))

@@ -99,7 +99,7 @@ Friend Class CommandBuilder
     ''' by position depend on that order.
     ''' </summary>
     Friend Function GetCommand(ByVal commandText As String, ByVal connection As IDbConnection, ByVal parameterCollection As DBParameterCollection, ByVal commandType As CommandType) As IDbCommand
-        Dim commandParameters As List(Of DbParameter)
+        Dim commandParameters As List(Of System.Data.Common.DbParameter)
         commandParameters = _paramBuilder.GetParameterCollection(parameterCollection)
 
         Dim command As IDbCommand

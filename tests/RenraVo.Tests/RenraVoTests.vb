@@ -1,0 +1,54 @@
+Imports System.Threading
+Imports NPOI.HSSF.UserModel
+Imports RenraVo.Wait
+
+Public Class RenraVoTests
+
+    <Fact>
+    Public Sub WaitWindowRunsTheWorkerOffTheUiThreadAndReturnsItsResult()
+        Dim uiThread As Integer = Thread.CurrentThread.ManagedThreadId
+        Dim result As Object = WaitWindow.Show(
+            Sub(sender, e)
+                e.Window.Style = Windows.Forms.ProgressBarStyle.Blocks
+                e.Window.Max = 100
+                e.Window.Percent = 50
+                e.Window.Message = "Half way"
+                e.Result = Thread.CurrentThread.ManagedThreadId <> uiThread
+            End Sub, "Testing")
+        Assert.Equal(True, result)
+    End Sub
+
+    <Fact>
+    Public Sub ExportWritesAnXlsWorkbookWithAHeaderRowThatReadsBack()
+        Dim table As New DataTable()
+        table.Columns.Add("ColVouNo", GetType(String))
+        table.Columns.Add("ColBillAmount", GetType(Double))
+        table.Rows.Add("INV-1", 1180.5)
+        table.Rows.Add("INV-2", DBNull.Value)
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".xls")
+        Try
+            Call New Export("Win").ExportDetails(table, Export.ExportFormat.Excel, file)
+            Using fs As New FileStream(file, FileMode.Open, FileAccess.Read)
+                Dim sheet = New HSSFWorkbook(fs).GetSheetAt(0)
+                Assert.Equal("ColBillAmount", sheet.GetRow(0).GetCell(1).StringCellValue)
+                Assert.Equal("INV-1", sheet.GetRow(1).GetCell(0).StringCellValue)
+                Assert.Equal(1180.5, sheet.GetRow(1).GetCell(1).NumericCellValue)
+                Assert.Equal("INV-2", sheet.GetRow(2).GetCell(0).StringCellValue)
+                Assert.Equal(2, sheet.LastRowNum)
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Theory>
+    <InlineData("Maharashtra", "27")>
+    <InlineData(" tamil nadu ", "33")>
+    <InlineData("Jammu & Kashmir", "01")>
+    <InlineData("", "")>
+    <InlineData("Atlantis", "")>
+    Public Sub StateListGivesTheGstStateCode(name As String, code As String)
+        Assert.Equal(code, StateList.GetStateCode(name))
+    End Sub
+
+End Class
