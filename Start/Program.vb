@@ -9,6 +9,12 @@ Module Program
         Dim rest = args.Skip(1).ToArray()
         Try
             Select Case args(0).ToLowerInvariant()
+                Case "licence", "register", "regstatus", "regcallback", "deregister", "otp", "pay", "txnstatus", "txncallback", "balance", "statement", "demo"
+                    Return Bank.Run(args(0).ToLowerInvariant(), rest)
+                Case "gstr2a" : Return ExportJsonVerbs.Gstr2a(rest)
+                Case "recordset" : Return ExportJsonVerbs.RecordsetRoundTrip(rest)
+                Case "mobilesync" : Return MobileSync.Run(rest)
+                Case "cancelirn" : Return EInvoiceVerbs.CancelIrn(rest)
                 Case Else
                     Console.WriteLine("unknown verb: " & args(0))
                     Return 1

@@ -10,7 +10,7 @@ namespace BankingApiLibrary
     [ClassInterface(ClassInterfaceType.AutoDual)]
     public class BaseModel
     {
-        protected string baseUrl = @"https://www.bankgateway.example/api/";
+        protected string baseUrl = System.Configuration.ConfigurationManager.AppSettings["BankApiBaseUrl"] ?? @"https://www.bankgateway.example/api/";
         protected string tokenValue = "YOUR_API_TOKEN";
     }
 
@@ -31,7 +31,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -90,7 +90,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -126,7 +126,7 @@ namespace BankingApiLibrary
             HttpWebResponse response;
             var result = client.UploadValues(url, "POST", client.QueryString);
             var resultString = Encoding.UTF8.GetString(result);
-            var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+            var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
             response = fieldInfo.GetValue(client) as HttpWebResponse;
             if (response != null)
             {
@@ -160,7 +160,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -242,7 +242,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -283,7 +283,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -324,7 +324,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -364,7 +364,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -406,7 +406,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
