@@ -197,6 +197,8 @@ Public Class ObvezaMail
                 mailMsg.Bcc.Add(New MailAddress(_BCC))
             End If
             mailMsg.Subject = _Subject
+            ' Mono sends a lone alternate view without its linked resources (the logo) unless Body is set.
+            mailMsg.Body = ""
 
             If _Attachment <> "" Then
                 Dim MultiAttach() As String = _Attachment.Split(",")
@@ -238,7 +240,7 @@ Public Class ObvezaMail
             If _ReplayTo.Trim() <> "" Then
                 mailMsg.ReplyTo = New MailAddress(_ReplayTo)
             End If
-            smtpClient.Timeout = 0
+            smtpClient.Timeout = 100000
             smtpClient.Send(mailMsg)
             Return True
         Catch ex As System.Exception

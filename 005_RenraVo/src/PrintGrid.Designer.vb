@@ -105,7 +105,7 @@ Partial Class PrintGrid
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(46, 16)
         Me.Label1.TabIndex = 0
-        Me.Label1.Text = "Label1"
+        Me.Label1.Text = "Title"
         '
         'TxtTitle
         '
@@ -121,7 +121,7 @@ Partial Class PrintGrid
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(46, 16)
         Me.Label2.TabIndex = 2
-        Me.Label2.Text = "Label2"
+        Me.Label2.Text = "Column Heading"
         '
         'Label3
         '
@@ -130,7 +130,7 @@ Partial Class PrintGrid
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(46, 16)
         Me.Label3.TabIndex = 3
-        Me.Label3.Text = "Label3"
+        Me.Label3.Text = "Grid Lines"
         '
         'Label4
         '
@@ -139,11 +139,12 @@ Partial Class PrintGrid
         Me.Label4.Name = "Label4"
         Me.Label4.Size = New System.Drawing.Size(46, 16)
         Me.Label4.TabIndex = 4
-        Me.Label4.Text = "Label4"
+        Me.Label4.Text = "Page No"
         '
         'CboColumnHeading
         '
         Me.CboColumnHeading.FormattingEnabled = True
+        Me.CboColumnHeading.Items.AddRange(New Object() {"On All Page", "On First Page", "None"})
         Me.CboColumnHeading.Location = New System.Drawing.Point(3, 89)
         Me.CboColumnHeading.Name = "CboColumnHeading"
         Me.CboColumnHeading.Size = New System.Drawing.Size(121, 24)
@@ -152,6 +153,7 @@ Partial Class PrintGrid
         'CboGridLineStyle
         '
         Me.CboGridLineStyle.FormattingEnabled = True
+        Me.CboGridLineStyle.Items.AddRange(New Object() {"All", "Vertical", "Horizontal", "None"})
         Me.CboGridLineStyle.Location = New System.Drawing.Point(149, 89)
         Me.CboGridLineStyle.Name = "CboGridLineStyle"
         Me.CboGridLineStyle.Size = New System.Drawing.Size(121, 24)
@@ -160,6 +162,7 @@ Partial Class PrintGrid
         'CboPageNo
         '
         Me.CboPageNo.FormattingEnabled = True
+        Me.CboPageNo.Items.AddRange(New Object() {"Top Right", "Bottom Right", "Bottom Center", "Bottom Left", "None"})
         Me.CboPageNo.Location = New System.Drawing.Point(294, 89)
         Me.CboPageNo.Name = "CboPageNo"
         Me.CboPageNo.Size = New System.Drawing.Size(121, 24)

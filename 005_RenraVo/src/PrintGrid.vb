@@ -537,6 +537,11 @@ Public Class PrintGrid
     End Sub
 
     Private Sub dlgPrintGrid_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' The options set by the caller reach the controls that the printing reads.
+        ChkSelectedRows.Checked = _PrintSelectedRows
+        ChkPrintDate.Checked = _PrintDate
+        CboGridLineStyle.Text = _ShowGridLines
+        CboColumnHeading.Text = _ColumnHeader
 
         ' PrintGridControl must be set before the form loads, or this line fails on Nothing.
         AddHandler _PrintGridControl.DataError, AddressOf HandleGridDataError

@@ -11,7 +11,10 @@ Friend Class AssemblyProvider
     Private _factory As DbProviderFactory = Nothing
 
     Public Sub New(ByVal providerName As String)
-        _factory = DbProviderFactories.GetFactory(providerName)
+        ' The framework's own rows come first in DbProviderFactories and hide a .config row of
+        ' the same invariant name, so the .config's system.data section is asked first.
+        Dim rows() As DataRow = CType(System.Configuration.ConfigurationManager.GetSection("system.data"), DataSet).Tables(0).Select("InvariantName = '" & providerName & "'")
+        _factory = If(rows.Length > 0, DbProviderFactories.GetFactory(rows(rows.Length - 1)), DbProviderFactories.GetFactory(providerName))
     End Sub
 
     Public ReadOnly Property Factory As DbProviderFactory

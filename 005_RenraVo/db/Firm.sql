@@ -1,0 +1,1 @@
+-- 005's Firm database (Jet stand-in: a SQLite file): only what the jobs use.

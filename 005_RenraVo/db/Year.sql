@@ -1,0 +1,1 @@
+-- 005's Year database (Jet stand-in: a SQLite file): only what the jobs use.
