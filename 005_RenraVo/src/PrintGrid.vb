@@ -391,7 +391,7 @@ Public Class PrintGrid
         End If
 
         ' Taking one row at a time, print the text of each cell in the row.
-        For Row0 As UInteger = PrevBreakRow To PrintGridControl.RowCount - 1
+        For Row0 As Integer = PrevBreakRow To PrintGridControl.RowCount - 1
 
             ' Hidden rows are skipped and take no page space.
             If Not PrintGridControl.Rows(Row0).Visible Then Continue For
