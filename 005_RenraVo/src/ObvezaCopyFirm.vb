@@ -36,6 +36,7 @@ Public Class ObvezaCopyFirm
         ' Nothing for an Integer is 0, so both tests reject only zero.
         If _FirmNumber = Nothing Or _FirmNumber = 0 Then Throw New Exception("Firm No Can't Allow 0 (Zero)")
 
+        ConnectionStringRoot = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & _WorkingPath & "\Root.mdb;Persist Security Info=False;Jet OLEDB:Database Password=ROOT_DB_PASSWORD"
         Me.Parent = _SetParent
         Me.Show()
     End Sub
@@ -45,8 +46,7 @@ Public Class ObvezaCopyFirm
         If _FirmNumber = Nothing Or _FirmNumber = 0 Then Throw New Exception("Firm No Can't Allow 0 (Zero)")
 
         If Not IO.File.Exists(_WorkingPath & "\Firm" & _FirmNumber & "\Firm" & _FirmNumber & ".mdb") Then Throw New Exception("Current Firm Data Is Invalid")
-        ' ConnectionStringRoot is set only here, and Load reads it to suggest the next firm
-        ' number.
+        ' Load reads ConnectionStringRoot to suggest the next firm number.
         ConnectionStringRoot = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & _WorkingPath & "\Root.mdb;Persist Security Info=False;Jet OLEDB:Database Password=ROOT_DB_PASSWORD"
         Me.ShowDialog()
     End Sub
@@ -446,7 +446,7 @@ Public Class ObvezaCopyFirm
                 ' The target path is the source path with the source folder swapped for the target
                 ' folder. For example, with source C:\W\Firm1 and target C:\W\Firm9,
                 ' C:\W\Firm1\Yr3\WinAcc3.mdb goes to C:\W\Firm9\Yr3\WinAcc3.mdb.
-                Dim targetFile = IO.Path.Combine(_TargetDirPath, file.FullName.Replace(_SourceDirPath & "\", ""))
+                Dim targetFile = IO.Path.Combine(_TargetDirPath, file.FullName.Replace(New IO.DirectoryInfo(_SourceDirPath).FullName & IO.Path.DirectorySeparatorChar, ""))
                 Dim targetDir = IO.Path.GetDirectoryName(targetFile)
 
                 If Not IO.Directory.Exists(targetDir) Then
@@ -552,7 +552,7 @@ Public Class ObvezaCopyFirm
 
         ' Inside the kept year folder, every .mdb except WinAcc<year>.mdb is deleted. Other file
         ' types stay.
-        For Each x In IO.Directory.GetFiles(path & "\yr" & _YearNumber)
+        For Each x In IO.Directory.GetFiles(path & "\Yr" & _YearNumber)
             Dim xdata As New IO.FileInfo(x)
             If Not xdata.Name.ToLower = "winacc" & _YearNumber & ".mdb" Then
                 If xdata.Extension.ToLower = ".mdb" Then

@@ -212,7 +212,7 @@ Public Class Copy
 					' 2) it exists but has a different size
 					' 3) it exists but has a different date
 
-					Dim sourceBase As String = instructions.SourceDirectoryInfoList(0).FullName.TrimEnd("\"c) & "\"
+					Dim sourceBase As String = instructions.SourceDirectoryInfoList(0).FullName.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
 					' The relative part is found by removing the source base with its trailing
 					' backslash, so C:\Data\a\b.txt under source C:\Data becomes a\b.txt and lands
 					' at <target>\a\b.txt.
