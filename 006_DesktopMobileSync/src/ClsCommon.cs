@@ -183,7 +183,7 @@ namespace DesktopMobileSync
             piDongalNo = Convert.ToString(args[3]);
 
             string[] values = null;
-            values = ReadPHP("http://dbconfig.example/DbDetails.php?DBDet=MobileDB").Split(new string[] { "," }, StringSplitOptions.None);
+            values = ReadPHP(System.Configuration.ConfigurationManager.AppSettings["DbDetailsUrl"] ?? "http://dbconfig.example/DbDetails.php?DBDet=MobileDB").Split(new string[] { "," }, StringSplitOptions.None);
 
             pDatabaseName = "kuber_erp_maindb";
             mDatabaseName = "km_" + piDongalNo + "_" + piFirmNo;
@@ -192,8 +192,8 @@ namespace DesktopMobileSync
             mDatabaseServerName = values[3];
             mobileApiLink = values[4];
 
-            p_ConnectionString = "server=" + mDatabaseServerName + ";database=" + pDatabaseName + ";uid=" + mDatabaseUsername + ";password=" + mDatabasePassword + ";";
-            s_ConnectionString = "server=" + mDatabaseServerName + ";database=" + mDatabaseName + ";uid=" + mDatabaseUsername + ";password=" + mDatabasePassword + ";";
+            p_ConnectionString = "server=" + mDatabaseServerName + ";database=" + pDatabaseName + ";uid=" + mDatabaseUsername + ";password=" + mDatabasePassword + ";AllowLoadLocalInfile=true;";
+            s_ConnectionString = "server=" + mDatabaseServerName + ";database=" + mDatabaseName + ";uid=" + mDatabaseUsername + ";password=" + mDatabasePassword + ";AllowLoadLocalInfile=true;";
         }
         public static void GetConnection()
         {
@@ -595,7 +595,7 @@ namespace DesktopMobileSync
         public static object InsertDataTableToDatabase(DataTable dTable, string sTableName, string[] sFieldList,int iLinesToSkip = 0)
         {
             int noOfRecordAffected = 0;
-            string path = Application.StartupPath + "\\" + sTableName + ".csv";
+            string path = Path.Combine(Application.StartupPath, sTableName + ".csv");
             try
             {
                 if (!File.Exists(path))
@@ -640,6 +640,7 @@ namespace DesktopMobileSync
                 bulkLoader.FileName = path;
                 bulkLoader.Timeout = 999999;
                 bulkLoader.NumberOfLinesToSkip = iLinesToSkip;
+                bulkLoader.Local = true;
                 bulkLoader.Columns.Clear();
                 foreach (var item in sFieldList)
                 {
@@ -677,7 +678,7 @@ namespace DesktopMobileSync
                         sw.Write(",");
                     }
                 }
-                sw.Write(sw.NewLine);
+                sw.Write("\r\n");
             }
             sw.Close();
             sw.Dispose();

@@ -317,7 +317,7 @@ namespace DesktopMobileSync
         public object InsertDataTableToDatabase(DataTable dTable, string sTableName, string[] sFieldList, int iLinesToSkip = 0)
         {
             int noOfRecordAffected = 0;
-            string path = Application.StartupPath + "\\" + sTableName + ".csv";
+            string path = Path.Combine(Application.StartupPath, sTableName + ".csv");
             try
             {
                 if (!File.Exists(path))
@@ -368,7 +368,8 @@ namespace DesktopMobileSync
                     LineTerminator = "\\r\\n",
                     FileName = path,
                     Timeout = 999999,
-                    NumberOfLinesToSkip = iLinesToSkip
+                    NumberOfLinesToSkip = iLinesToSkip,
+                    Local = true
                 };
                 
                 bulkLoader.Columns.Clear();
@@ -409,7 +410,7 @@ namespace DesktopMobileSync
                         sw.Write(",");
                     }
                 }
-                sw.Write(sw.NewLine);
+                sw.Write("\r\n");
             }
             sw.Close();
             sw.Dispose();

@@ -1,0 +1,7 @@
+namespace DesktopMobileSync
+{
+    public enum SyncType
+    {
+        Mobile
+    }
+}
