@@ -119,7 +119,7 @@ Public Class eWayBillJson
                     AddStringValue(child, "productName", dtFillterd2.Rows(i).Item("ColProduct") & "".ToString)
                     AddStringValue(child, "productDesc", dtFillterd2.Rows(i).Item("ColDescription") & "".ToString)
                     AddIntegerValue(child, "hsnCode", dtFillterd2.Rows(i).Item("ColHSN") & "".ToString)
-                    AddDecimalValue(child, "quantity", dtFillterd2.Rows(i).Item("ColQty") & "".ToString)
+                    AddDecimalValue(child, "quantity", dtFillterd2.Rows(i).Item("ColQty") & "".ToString, _NumberOfDecimalInQuantity)
                     AddStringValue(child, "qtyUnit", If((dtFillterd2.Rows(i).Item("ColUnit") & "".ToString) <> "", dtFillterd2.Rows(i).Item("ColUnit").ToString.Substring(0, 3), ""))
                     AddDecimalValue(child, "taxableAmount", dtFillterd2.Rows(i).Item("ColAssValue") & "".ToString)
                     AddDecimalValue(child, "sgstRate", dtFillterd2.Rows(i).Item("ColSGSTPercent") & "".ToString)
@@ -277,17 +277,18 @@ Public Class eWayBillJson
         Next
     End Sub
 
-    Private Sub AddDecimalValue(ByRef jobj As JObject, ByVal ItmName As String, ByVal valToAdd As String)
+    Private Sub AddDecimalValue(ByRef jobj As JObject, ByVal ItmName As String, ByVal valToAdd As String, Optional ByVal decimals As Integer = -1)
         Dim strtemp As String = Nothing
+        If decimals < 0 Then decimals = _NumberOfDecimalInAmount
         If _RemoveDecimalIfZero Then
-            strtemp = Convert.ToDecimal(valToAdd).ToString("0.##")
+            strtemp = Decimal.Parse(valToAdd, System.Globalization.NumberStyles.Float).ToString("0." & New String("#"c, decimals))
             If strtemp.Contains(".") Then
                 jobj(ItmName) = Convert.ToDecimal(strtemp)
             Else
                 jobj(ItmName) = Convert.ToInt32(strtemp)
             End If
         Else
-            jobj(ItmName) = Math.Round(Convert.ToDecimal(valToAdd), _NumberOfDecimalInAmount)
+            jobj(ItmName) = Math.Round(Decimal.Parse(valToAdd, System.Globalization.NumberStyles.Float), decimals)
         End If
     End Sub
 

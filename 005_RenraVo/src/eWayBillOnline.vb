@@ -138,7 +138,7 @@ Imports RenraVo.DataAccess
 
 #Region "Local Variable And Constant"
     Private _Client As WebClient
-    Private _BaseUrl As String = "https://ewaybill.example/api/"
+    Private _BaseUrl As String = If(System.Configuration.ConfigurationManager.AppSettings("eWayBillBaseUrl"), "https://ewaybill.example/api/")
     Private _RetData As Object
     Private _ResponseString As String
     Private _JsonObject As JObject
@@ -327,7 +327,6 @@ Imports RenraVo.DataAccess
         _Client.QueryString.Add("straesKey", _StraesKey)
         _Client.QueryString.Add("sek", _Sek)
         _Client.QueryString.Add("ewbno", _EwayBillNumber)
-        _Client.QueryString.Add("ewbno", _EwayBillNumber)
         'Call upload value so it get posted.
         _RetData = _Client.UploadValues(_BaseUrl & "UpdateVehicle", "POST", _Client.QueryString)
 
@@ -352,7 +351,7 @@ Imports RenraVo.DataAccess
         _Client.QueryString.Add("straesKey", _StraesKey)
         _Client.QueryString.Add("sek", _Sek)
         _Client.QueryString.Add("ewbno", _EwayBillNumber)
-        _Client.QueryString.Add("ewbno", _EwayBillNumber)
+        _Client.QueryString.Add("jsonstring", strVehDetJson)
         'Call upload value so it get posted.
         _RetData = _Client.UploadValues(_BaseUrl & "UpdateVehicle", "POST", _Client.QueryString)
 
@@ -626,7 +625,7 @@ Imports RenraVo.DataAccess
 #Region "Data Reader for Data Table"
     Private Sub AddDecimalValue(ByRef jobj As JObject, ByVal ItmName As String, ByVal valToAdd As String)
         Dim tmpValue As String = Nothing
-        tmpValue = Convert.ToDecimal(valToAdd).ToString("0.##")
+        tmpValue = Decimal.Parse(valToAdd, System.Globalization.NumberStyles.Float).ToString("0.##")
 
         If tmpValue.Contains(".") Then
             jobj(ItmName) = Convert.ToDecimal(tmpValue)
@@ -820,7 +819,7 @@ Imports RenraVo.DataAccess
                 AddStringValue(objJMain, "transDocNo", drItem.Item("ColTransDocNo") & "".ToString)
 
                 'Set Movement List.
-                If drItem.Item("ColVehicleNo") = "" Then
+                If drItem.Item("ColVehicleNo") & "" = "" Then
                     AddStringValue(objJMain, "transMode", "")
                 Else
                     AddStringValue(objJMain, "transMode", getTransMode(drItem.Item("ColTransMode") & "".ToString))
@@ -842,7 +841,7 @@ Imports RenraVo.DataAccess
                 arrMainJSON.Add(objJMain)
 
                 'Convert Jason To String Value.
-                strJSON = objJMain.ToString
+                strJSON = If(arrMainJSON.Count = 1, objJMain.ToString, arrMainJSON.ToString)
 
                 'Delete File If exists.
                 Dim strFileName = DownloadPath.Replace(".pdf", ".json")
