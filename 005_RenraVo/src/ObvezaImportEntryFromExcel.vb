@@ -269,6 +269,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         Me.Panel1.Name = "Panel1"
         Me.Panel1.Size = New System.Drawing.Size(213, 27)
         Me.Panel1.TabIndex = 9
+        Me.Panel1.MinimumSize = Me.Panel1.Size
         '
         'TxtBillTypeCentral
         '

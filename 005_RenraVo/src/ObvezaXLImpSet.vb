@@ -325,7 +325,7 @@ Public Class ObvezaXLImpSet
             SaveImportSetting(isIns, sSetCode, "Product SGST Amount", TxtSGST.Text, 24)
             SaveImportSetting(isIns, sSetCode, "Product Assessable Amount", TxtProdAmount.Text, 25)
             SaveImportSetting(isIns, sSetCode, "Local Bill Type Code", TxtBillTypeLocal.xCodeValue, 26)
-            SaveImportSetting(isIns, sSetCode, "Central Bill Type Code", TxtBillTypeCentral.xCodeValue, 27)
+            SaveImportSetting(isIns, sSetCode, "Central Bill Type Code", TxtBillTypeCentral.xCodeValue & "", 27)
             ' CheckState is stored as its numeric value. ModifyData converts it back the same way.
             SaveImportSetting(isIns, sSetCode, "Auto Add Party", ChkAutoAddParty.CheckState, 28)
             SaveImportSetting(isIns, sSetCode, "Auto Add Product", ChkAutoAddProd.CheckState, 29)

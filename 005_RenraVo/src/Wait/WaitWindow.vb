@@ -29,7 +29,9 @@ Public Class WaitWindow
                         Catch ex As Exception
                             failure = ex
                         End Try
-                        window.OnForm(Sub() window._form.Close())
+                        ' DialogResult ends the dialog also when it is not the active form, where Mono
+                        ' ignores Close while another modal form (the caller's) is active.
+                        window.OnForm(Sub() window._form.DialogResult = DialogResult.OK)
                     End Sub)
                 t.IsBackground = True
                 t.Start()
