@@ -8,7 +8,7 @@ INSERT INTO FirmInfo (ColGSTIN) VALUES ('27AAACR1234A1Z5');
 -- and accounts); below, the lines of bills (WaT52) and orders (WaT53), the ledger (WaT74, Col93 C/D)
 -- and the masters it adds: parties (WaM02), cities/areas (WaM03), salesmen (ComDB), products (WaM20), HSN codes (WaM22).
 CREATE TABLE WaT51 (Col99 TEXT, Col94 DOUBLE, Co99 INT, Col98 DATETIME, Col97 TEXT, Col96 TEXT, Col95 TEXT, Col93 DOUBLE, Col92 DATETIME, Col91 TEXT, Col90 TEXT, Col50 TEXT, Col88 INT, Col86 DATETIME, Col85 TEXT, Col84 TEXT, Col83 TEXT, ColJob TEXT, Col82 TEXT,
-  Col55 TEXT, Col45 TEXT, Col46 TEXT, Col25 TEXT, Col25S TEXT, Col1 INT, Col1F INT, ColQtyTot DOUBLE, ColUserCode TEXT, ColRAmt DOUBLE, ColVATClass TEXT, ColRevCharge TEXT, ColTCNatPay INT,
+  Col55 TEXT, Col45 TEXT, Col46 TEXT, Col25 TEXT, Col25S TEXT, Col1 INT, Col1F INT, ColQtyTot DOUBLE, ColUserCode TEXT, ColRAmt DOUBLE, ColDAmt DOUBLE, Col94XX DOUBLE, ColBillType INT, ColVATClass TEXT, ColRevCharge TEXT, ColTCNatPay INT,
   ExpA1400 DOUBLE, ExpX1400 TEXT, ExpA1500 DOUBLE, ExpX1500 TEXT, ExpA1600 DOUBLE, ExpX1600 TEXT, ExpA1700 DOUBLE, ExpX1700 TEXT, ExpA1800 DOUBLE, ExpX1800 TEXT);
 -- E-way bill data, one row per item of a bill (ColCode = the voucher's WaT51.Col99).
 CREATE TABLE WaeWayBill (ColCode TEXT, ColSupplyType TEXT, ColSubType TEXT, ColDocType TEXT, ColDocNo TEXT, ColDocDate DATETIME,
@@ -31,7 +31,7 @@ CREATE TABLE WaM35 (Col99 TEXT, Col98 TEXT, Col87 TEXT, Col95 TEXT, Col86 INT);
 CREATE TABLE WaM02 (Col99 TEXT, Col98 TEXT, ColVATClass TEXT, Col80 DOUBLE, Col79 DOUBLE, Col78 DOUBLE, Col77 DOUBLE, Col80XX DOUBLE, Col98A TEXT, Col75 TEXT, Col74 TEXT, Col73 TEXT, Col82 TEXT, Col87 TEXT, Col86 TEXT, Col89 TEXT, Col88 TEXT,
   Col96 TEXT, Col95 TEXT, Col94 TEXT, Col93 TEXT, Col92 TEXT, Col092 TEXT, Col1 INT, Col980 TEXT, Col981 TEXT, ColBillType INT, ColVATTaxPer DOUBLE, ColActive INT, ColGSTIN TEXT, ColGSTType INT,
   Col62 TEXT, Col61 TEXT, ColPartyCategoryCode TEXT, ColPartyCategoryName TEXT, ColSMCode TEXT, ColSMName TEXT, ColStateCode TEXT, ColStateName TEXT);
-INSERT INTO WaM02 (Col99, Col98, ColVATClass) VALUES ('CACASHACC', 'Cash', ''), ('SRNDACC', 'Round Off', ''),
+INSERT INTO WaM02 (Col99, Col98, ColVATClass) VALUES ('CACASHACC', 'Cash', ''), ('SRNDACC', 'Round Off', ''), ('WBank', 'Bank', ''),
   ('S0010', 'Sales Local Tax Free', 'GST001'), ('S001500', 'Sales Local 5%', ''), ('S0011200', 'Sales Local 12%', ''), ('S0011800', 'Sales Local 18%', ''), ('S0012800', 'Sales Local 28%', ''),
   ('S0030', 'Sales Central Tax Free', 'GST002'), ('S003500', 'Sales Central 5%', ''), ('S0031200', 'Sales Central 12%', ''), ('S0031800', 'Sales Central 18%', ''), ('S0032800', 'Sales Central 28%', ''),
   ('P0020', 'Purchase Local Tax Free', 'GST001'), ('P002500', 'Purchase Local 5%', ''), ('P0021200', 'Purchase Local 12%', ''), ('P0021800', 'Purchase Local 18%', ''), ('P0022800', 'Purchase Local 28%', ''),
@@ -43,12 +43,13 @@ INSERT INTO WaM02 (Col99, Col98, ColVATClass) VALUES ('CACASHACC', 'Cash', ''), 
 -- it empties the table). "Remove Transaction":
 CREATE TABLE WaT52 (Col99 TEXT, Col98 DATETIME, Col97 TEXT, Col96 TEXT, Col95 DOUBLE, Col95D DOUBLE, Col94 DOUBLE, Col93 DOUBLE, Col92 DATETIME, Col90 TEXT, Col88 INT, Col87 INT, Col86 INT, Col85 INT,
   Col79 TEXT, Col78 TEXT, Col77 TEXT, Col54 INT, Col1 INT, ColID TEXT, ColAssVal DOUBLE, ColSPRate DOUBLE, ColTaxPer DOUBLE, ColWeightC DOUBLE, ColBatX1 DOUBLE, ColTaxPerAdd DOUBLE, ColTaxPaidTaxRate DOUBLE,
-  UXXRemark1 TEXT, UXXSchAmt DOUBLE, UXXDiscAmt DOUBLE, ColIGST DOUBLE, ColCGST DOUBLE, ColSGST DOUBLE, ColGSTCess DOUBLE, ColGSTCess2 DOUBLE);
+  UXXRemark1 TEXT, UXXSchAmt DOUBLE, UXXDiscAmt DOUBLE, UXXAdd DOUBLE, ColIGST DOUBLE, ColCGST DOUBLE, ColSGST DOUBLE, ColGSTCess DOUBLE, ColGSTCess2 DOUBLE);
 CREATE TABLE WaT53 (Col99 TEXT, Col98 DATETIME, Col97 TEXT, Col96 TEXT, Col95 DOUBLE, Col95B DOUBLE, Col95D DOUBLE, Col95DB DOUBLE, Col94 DOUBLE, Col93 DOUBLE, Col92 DATETIME, Col88 INT, Col87 INT, Col86 INT,
   Col79 TEXT, Col78 TEXT, Col67 INT, Col66 TEXT, Col54 INT, Col1 INT, ColID TEXT, ColPendC DOUBLE, UXXSchAmt DOUBLE, UXXDiscAmt DOUBLE, ColIGST DOUBLE, ColGSTCess DOUBLE, ColGSTCess2 DOUBLE);
 CREATE TABLE WaT74 (Col99 TEXT, Co99 INT, Col98 DATETIME, Col97 TEXT, Col96 TEXT, Col95 TEXT, Col94 DOUBLE, Col93 TEXT, Col92 DATETIME, Col91 TEXT, Col88 INT, Col87 INT, Col50 TEXT, Col45 TEXT, Col46 TEXT, Col1 INT, ColGSTAssVal DOUBLE);
 CREATE TABLE WaT51_1 (Col99 TEXT);
-CREATE TABLE WaT51_2 (Col99 TEXT);
+-- Web imports: the receipt of each imported voucher and the web shop's record and company ids.
+CREATE TABLE WaT51_2 (Col99 TEXT, ColAutoProd INT, ColDebitAccCode TEXT, ColPOSEntry TEXT, ColMultiPay TEXT, ColWalletAmt DOUBLE, ColWalletAccCode TEXT, ColWalletDet TEXT, ColWebRecID TEXT, ColWebComID TEXT);
 CREATE TABLE WaT51_AR (Col99 TEXT);
 CREATE TABLE WaT52DO (Col99 TEXT);
 CREATE TABLE WaT52_Rent (Col99 TEXT);

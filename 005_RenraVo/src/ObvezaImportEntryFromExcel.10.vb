@@ -41,9 +41,11 @@ Partial Public Class ObvezaImportEntryFromExcel
                 ModPubFun.xlProductDupCheckOn = .Rows(4).Item("Col97")
                 ModPubFun.xlAutoAddParty = .Rows(5).Item("Col97")
                 ModPubFun.xlAutoAddProd = .Rows(6).Item("Col97")
-                _APICallerCompanyID = .Rows(7).Item("Col97")
-                _APIToDownloadData = .Rows(8).Item("Col97")
-                _APIToCallBack = .Rows(9).Item("Col97")
+                ' A blank provider ID or address in the setting keeps the one the caller set
+                ' (APICallerCompanyID, APIToDownloadData, APIToCallBack).
+                If .Rows(7).Item("Col97") & "" <> "" Then _APICallerCompanyID = .Rows(7).Item("Col97")
+                If .Rows(8).Item("Col97") & "" <> "" Then _APIToDownloadData = .Rows(8).Item("Col97")
+                If .Rows(9).Item("Col97") & "" <> "" Then _APIToCallBack = .Rows(9).Item("Col97")
                 ModPubFun.xlExpLess = .Rows(10).Item("Col97")
                 ModPubFun.xlExpAdd = .Rows(11).Item("Col97")
                 TxtBillTypeLocal.xCodeValue = ModPubFun.xlBillTypeLocal
@@ -145,10 +147,10 @@ Partial Public Class ObvezaImportEntryFromExcel
                     dtExp = _dbHelperYear.ExecuteDataTable("Select Col99, Col88 From WaM37 Where Col99 = '" & Replace(ModPubFun.xlExpAdd, "'", "''") & "'")
                     If dtExp.Rows.Count > 0 Then _ExpAddAccCode = dtExp.Rows(0).Item("Col88") & ""
                 End If
-                If .Rows.Count > 39 Then
+                If .Rows.Count > 40 Then
                     ModPubFun.xlPrState = .Rows(40).Item("Col97")
                 End If
-                If .Rows.Count > 40 Then
+                If .Rows.Count > 42 Then
                     ModPubFun.xlLessExpCol = .Rows(41).Item("Col97")
                     ModPubFun.xlAddExpCol = .Rows(42).Item("Col97")
                 End If

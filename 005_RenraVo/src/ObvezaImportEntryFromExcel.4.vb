@@ -12,6 +12,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         e.Window.Style = ProgressBarStyle.Blocks
         e.Window.Percent = 0
         e.Window.Max = 100
+        bIsAnyError = False
         Try
             ' The local bill type is required for every import type, orders included.
             If TxtBillTypeLocal.xCodeValue = "" Then
@@ -179,7 +180,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                 End If
 
                 If xlProductDupCheckOn = "Alias" Then
-                    If Trim(GrdDisplay.Item("ColProdName", GrdDisplay.Rows(intRow).Index).Value & "") = "" Then
+                    If Trim(GrdDisplay.Item("ColProdAlias", GrdDisplay.Rows(intRow).Index).Value & "") = "" Then
                         strError = "Product Alias is blank can not save entry "
                     End If
                 End If
@@ -297,7 +298,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                     ' the product total less and plus the row's expenses. With round-off on,
                     ' 1234.56 - 10 + 5 = 1229.56 gives a bill of 1230 and a round-off of 0.44.
                     ' Math.Round rounds halves to even, so 1228.5 becomes 1228.
-                    If pStrT51VATClassCodeLocal = "GST007" Or pStrT51VATClassCodeCentral = "GST008" Then
+                    If IIf(Val(GrdDisplay.Item("ColTotIGST", GrdDisplay.Rows(intRow).Index).Value) = 0, pStrT51VATClassCodeLocal = "GST007", pStrT51VATClassCodeCentral = "GST008") Then
                         If xlRoundOffBillAmount = 1 Then
                             ' Expenses come from this row's ExpLessA and ExpAddA, not from a
                             ' per-bill sum. Each row of a bill gets its own bill amount from the
@@ -345,7 +346,7 @@ Partial Public Class ObvezaImportEntryFromExcel
 
                 ' These classes carry no separate tax accounts, so the codes set just above are
                 ' cleared.
-                If pStrT51VATClassCodeLocal = "GST007" Or pStrT51VATClassCodeCentral = "GST008" Then
+                If IIf(Val(GrdDisplay.Item("ColTotIGST", GrdDisplay.Rows(intRow).Index).Value) = 0, pStrT51VATClassCodeLocal = "GST007", pStrT51VATClassCodeCentral = "GST008") Then
                     GrdDisplay.Item("ColIGSTAccCode", GrdDisplay.Rows(intRow).Index).Value = ""
                     GrdDisplay.Item("ColCGSTAccCode", GrdDisplay.Rows(intRow).Index).Value = ""
                     GrdDisplay.Item("ColSGSTAccCode", GrdDisplay.Rows(intRow).Index).Value = ""

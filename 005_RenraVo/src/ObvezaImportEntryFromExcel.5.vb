@@ -165,7 +165,7 @@ Partial Public Class ObvezaImportEntryFromExcel
 
             If Len(sPrAdd) > 200 Then
                 sPrAdd3 = Mid(sPrAdd, 201)
-                sPrAdd2 = Mid(sPrAdd, 101, 200)
+                sPrAdd2 = Mid(sPrAdd, 101, 100)
                 sPrAdd1 = Mid(sPrAdd, 1, 100)
             ElseIf Len(sPrAdd) > 100 Then
                 sPrAdd3 = ""

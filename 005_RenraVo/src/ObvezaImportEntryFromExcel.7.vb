@@ -211,7 +211,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         dbParam.Add(New DBParameter("@ColBatX1", 0))
         dbParam.Add(New DBParameter("@ColTaxPerAdd", 0))
         dbParam.Add(New DBParameter("@ColTaxPaidTaxRate", 0))
-        dbParam.Add(New DBParameter("@UXXRemark1", Val(GrdDisplay.Item("ColProdRemark", GrdDisplay.Rows(i).Index).Value & "")))
+        dbParam.Add(New DBParameter("@UXXRemark1", GrdDisplay.Item("ColProdRemark", GrdDisplay.Rows(i).Index).Value & ""))
         dbParam.Add(New DBParameter("@UXXSchAmt", Val(GrdDisplay.Item("ColSchAmt", GrdDisplay.Rows(i).Index).Value & "")))
         dbParam.Add(New DBParameter("@UXXDiscAmt", Val(GrdDisplay.Item("ColDiscAmt", GrdDisplay.Rows(i).Index).Value & "")))
 

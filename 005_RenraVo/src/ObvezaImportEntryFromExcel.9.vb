@@ -27,7 +27,7 @@ Partial Public Class ObvezaImportEntryFromExcel
             ' An empty ColSel marks an unselected row; nothing is created for it.
             If drForCity("ColSel") = "" Then Continue For
             ' Rows with no city are not sent to AddCityArea.
-            If (drForCity("ColPrCity") & "".Trim) = "" Then Continue For
+            If (drForCity("ColPrCity") & "").Trim = "" Then Continue For
             sCityCode = AddCityArea("C", drForCity("ColPrCity") & "")
             ' This loop writes the code into every grid row with the same city, whether or not
             ' that row is selected.
@@ -45,7 +45,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         For g = 0 To dtForCity.Rows.Count - 1
             drForCity = dtForCity.Rows(g)
             If drForCity("ColSel") = "" Then Continue For
-            If (drForCity("ColPrSalesman") & "".Trim) = "" Then Continue For
+            If (drForCity("ColPrSalesman") & "").Trim = "" Then Continue For
             sCityCode = AddSalesMan(drForCity("ColPrSalesman") & "")
             For gg = 0 To GrdDisplay.RowCount - 1
                 If (GrdDisplay("ColPrSalesman", GrdDisplay.Rows(gg).Index).Value & "") = drForCity("ColPrSalesman") Then
@@ -62,7 +62,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         For g = 0 To dtForCity.Rows.Count - 1
             drForCity = dtForCity.Rows(g)
             If drForCity("ColSel") = "" Then Continue For
-            If (drForCity("ColPrType") & "".Trim) = "" Then Continue For
+            If (drForCity("ColPrType") & "").Trim = "" Then Continue For
             sCityCode = AddCityArea("P", drForCity("ColPrType") & "")
             For gg = 0 To GrdDisplay.RowCount - 1
                 If (GrdDisplay("ColPrType", GrdDisplay.Rows(gg).Index).Value & "") = drForCity("ColPrType") Then
@@ -78,7 +78,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         For g = 0 To dtForCity.Rows.Count - 1
             drForCity = dtForCity.Rows(g)
             If drForCity("ColSel") = "" Then Continue For
-            If (drForCity("ColPrCategory") & "".Trim) = "" Then Continue For
+            If (drForCity("ColPrCategory") & "").Trim = "" Then Continue For
             sCityCode = AddCityArea("D", drForCity("ColPrCategory") & "")
             For gg = 0 To GrdDisplay.RowCount - 1
                 If (GrdDisplay("ColPrCategory", GrdDisplay.Rows(gg).Index).Value & "") = drForCity("ColPrCategory") Then
@@ -94,7 +94,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         For g = 0 To dtForCity.Rows.Count - 1
             drForCity = dtForCity.Rows(g)
             If drForCity("ColSel") = "" Then Continue For
-            If (drForCity("ColPrArea") & "".Trim) = "" Then Continue For
+            If (drForCity("ColPrArea") & "").Trim = "" Then Continue For
             sCityCode = AddCityArea("A", drForCity("ColPrArea") & "")
             For gg = 0 To GrdDisplay.RowCount - 1
                 If (GrdDisplay("ColPrArea", GrdDisplay.Rows(gg).Index).Value & "") = drForCity("ColPrArea") Then
@@ -121,7 +121,7 @@ Partial Public Class ObvezaImportEntryFromExcel
             drForCity = dtForCity.Rows(g)
             If drForCity("ColSel") = "" Then Continue For
 
-            If (drForCity("ColPrName") & "".Trim) = "" Then Continue For
+            If (drForCity("ColPrName") & "").Trim = "" Then Continue For
             sResult = AddPartyAccount((drForCity("ColPrName") & ""), drForCity("ColPrAlias") & "", (drForCity("ColPrAddress") & ""),
                                           drForCity("ColCityCode") & "", (drForCity("ColPrCity") & ""),
                                           drForCity("ColPrMobile") & "", drForCity("ColPrGSTIN") & "",
@@ -188,7 +188,8 @@ Partial Public Class ObvezaImportEntryFromExcel
         ElseIf xlPartyDupCheckOn = "Only Mobile" Then
             ColNameSearch = "ColPrMobile = '" & GrdDisplay("ColPrMobile", GrdDisplay.Rows(iRow).Index).Value.ToString.Replace("'", "''") & "'"
         End If
-        drDuplicateRow = dtForSearch.Select(ColNameSearch)
+        ' Only selected rows were given a code; an unselected one (e.g. a duplicate) of the same party has none.
+        drDuplicateRow = dtForSearch.Select(ColNameSearch & " And ColSel = '*'")
         If drDuplicateRow.Length > 0 Then
             Return drDuplicateRow(0)("ColPrCodeNew") & ""
         Else
@@ -267,7 +268,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         ElseIf xlProductDupCheckOn = "Alias" Then
             ColNameSearch = "ColProdAlias='" & GrdDisplay("ColProdAlias", GrdDisplay.Rows(iRow).Index).Value.ToString.Replace("'", "''") & "'"
         End If
-        drDuplicateRow = dt.Select(ColNameSearch)
+        drDuplicateRow = dt.Select(ColNameSearch & " And ColSel = '*'")
         If drDuplicateRow.Length > 0 Then
             Return drDuplicateRow(0)("ColProdCodeNew")
         Else
@@ -286,8 +287,8 @@ Partial Public Class ObvezaImportEntryFromExcel
 
         ColNameSearch = "ColHSNCode='" & GrdDisplay("ColHSNCode", GrdDisplay.Rows(iRow).Index).Value.ToString.Replace("'", "''") & "' " & vbCrLf &
                     "                    And ColGSTPer=" & Val(GrdDisplay("ColGSTPer", GrdDisplay.Rows(iRow).Index).Value & "") & " " & vbCrLf &
-                    "                    And ColCessPer=" & Val(GrdDisplay("ColCessPer", GrdDisplay.Rows(iRow).Index).Value & "") & ""
-        drDuplicateRow = dt.Select(ColNameSearch)
+                    "                    And IsNull(ColCessPer, 0)=" & Val(GrdDisplay("ColCessPer", GrdDisplay.Rows(iRow).Index).Value & "") & ""
+        drDuplicateRow = dt.Select(ColNameSearch & " And ColSel = '*'")
         If drDuplicateRow.Length > 0 Then
             Return drDuplicateRow(0)("ColHSNCodeNew")
         Else
