@@ -15,6 +15,18 @@ Module Program
                 Case "recordset" : Return ExportJsonVerbs.RecordsetRoundTrip(rest)
                 Case "mobilesync" : Return MobileSync.Run(rest)
                 Case "cancelirn" : Return EInvoiceVerbs.CancelIrn(rest)
+                Case "mail" : Return RenraMail.Run(rest)
+                Case "printgrid" : Return RenraPrint.Run(rest)
+                Case "einvoice" : Return RenraInvoice.Serialize(rest)
+                Case "irnreply" : Return RenraInvoice.Reply(rest)
+                Case "ewayjson" : Return EWayBillVerbs.Json(rest)
+                Case "ewaybill", "ewaygenerate", "ewaycancel", "ewayreject", "ewayvehicle", "ewaypdf", "ewaydetail"
+                    Return EWayBillVerbs.Online(args(0).ToLowerInvariant(), rest)
+                Case "import" : Return RenraImport.Run(rest)
+                Case "webimport" : Return RenraWebImport.Run(rest)
+                Case "xls" : Return ImportWorkbook.Run(rest)
+                Case "copyfirm", "copyfirmshow" : Return CopyFirmVerbs.Run(args(0).ToLowerInvariant(), rest)
+                Case "copydir" : Return CopyFirmVerbs.CopyDir(rest)
                 Case Else
                     Console.WriteLine("unknown verb: " & args(0))
                     Return 1

@@ -283,8 +283,8 @@ Module ModPubFun
     Public Function Num2Word(pNum As Double) As String
         On Error GoTo procError
         Dim Tens_Words(), Ones_Words(), Positions() As String
-        Ones_Words = New String() {"", "One", "Two", "Three", "Four", "Five", "Six", "Seven", "Eight", "Nine", "Ten", "Eleven", "Twelve", "Thirteen", "Fourteen", "Fifteen", "Sixteen", "Seventeen", "Eighteen", "Ninteen"}
-        Tens_Words = New String() {Nothing, "Ten", "Twenty", "Thirty", "Fourty", "Fifty", "Sixty", "Seventy", "Eighty", "Ninty", Nothing}
+        Ones_Words = New String() {"", "One", "Two", "Three", "Four", "Five", "Six", "Seven", "Eight", "Nine", "Ten", "Eleven", "Twelve", "Thirteen", "Fourteen", "Fifteen", "Sixteen", "Seventeen", "Eighteen", "Nineteen"}
+        Tens_Words = New String() {Nothing, "Ten", "Twenty", "Thirty", "Forty", "Fifty", "Sixty", "Seventy", "Eighty", "Ninety", Nothing}
         Positions = New String() {"", "Hundred", "Thousand", "Lakh", "Crore", Nothing}
         Dim WordNumber As String = String.Empty
         Dim withoutDecimalsInteger As Long

@@ -197,7 +197,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         ' sequence.
         strVoucherCode = "JRJ" & lngVouNum
         Dim StrReceiptAccountCode As String = String.Empty
-        Dim ReceiptInWord As String = Num2Word(GrdDisplay("ReceiptAmount", GrdDisplay.Rows(i).Index).Value)
+        Dim ReceiptInWord As String = Num2Word(Val(GrdDisplay("ReceiptAmount", GrdDisplay.Rows(i).Index).Value & ""))
 
         ' Only the exact value "PayTM" posts to the PayTM account. Every other receipt type posts
         ' to WBank.

@@ -48,13 +48,15 @@ Partial Public Class ObvezaImportEntryFromExcel
         Pcol.Add(New DBParameter("@UXXSchAmt", Val(GrdDisplay.Item("ColSchAmt", GrdDisplay.Rows(i).Index).Value & "")))
         Pcol.Add(New DBParameter("@UXXDiscAmt", Val(GrdDisplay.Item("ColDiscAmt", GrdDisplay.Rows(i).Index).Value & "")))
         Pcol.Add(New DBParameter("@ColIGST", Val(GrdDisplay.Item("ColGSTPer", GrdDisplay.Rows(i).Index).Value)))
-        Pcol.Add(New DBParameter("@ColGSTCess", Val(GrdDisplay.Item("ColCessPer", GrdDisplay.Rows(i).Index).Value)))
-        Pcol.Add(New DBParameter("@ColGSTCess2", Val(GrdDisplay.Item("ColCessQty", GrdDisplay.Rows(i).Index).Value)))
+        Pcol.Add(New DBParameter("@ColGSTCess", Val(GrdDisplay.Item("ColCessPer", GrdDisplay.Rows(i).Index).Value & "")))
+        Pcol.Add(New DBParameter("@ColGSTCess2", Val(GrdDisplay.Item("ColCessQty", GrdDisplay.Rows(i).Index).Value & "")))
         ' Each user-defined field name must exist both as a grid column and as a WaT53 column,
         ' since the same name is used for both.
-        For k As Integer = 0 To xlUFMiddle.Count - 1
-            Pcol.Add(New DBParameter("@" & xlUFMiddle(k).DbFieldName, GrdDisplay.Item(xlUFMiddle(k).DbFieldName, GrdDisplay.Rows(i).Index).Value))
-        Next
+        If xlUFMiddle IsNot Nothing Then
+            For k As Integer = 0 To xlUFMiddle.Count - 1
+                Pcol.Add(New DBParameter("@" & xlUFMiddle(k).DbFieldName, GrdDisplay.Item(xlUFMiddle(k).DbFieldName, GrdDisplay.Rows(i).Index).Value))
+            Next
+        End If
 
         _dbHelperYear.InsertParamCollection("WaT53", Pcol, transactionYear, "@")
 

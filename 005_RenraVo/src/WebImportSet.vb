@@ -212,7 +212,7 @@ Public Class WebImportSet
             _transaction = _dbHelperFirm.BeginTransaction
             SaveImportSetting(isIns, sCode, "Setting Name", TxtSettingName.Text.Trim, 0)                                    'Setting Name Index = 000
             SaveImportSetting(isIns, sCode, "Local Bill Type Code", TxtBillTypeLocal.xCodeValue, 1)                        'Local Bill Type Code - xCodeValue
-            SaveImportSetting(isIns, sCode, "Central Bill Type Code", TxtBillTypeCentral.xCodeValue, 2)                    'Central Bill Type Code -xCodeValue
+            SaveImportSetting(isIns, sCode, "Central Bill Type Code", TxtBillTypeCentral.xCodeValue & "", 2)                    'Central Bill Type Code -xCodeValue
             SaveImportSetting(isIns, sCode, "Party Duplication Checking Type", CboPartyDupCheckOn.Text, 3)                'Party Dup Check Type - text
             SaveImportSetting(isIns, sCode, "Product Duplication Checking Type", CboProductDupCheckOn.Text, 4)            'Product Dup Check Type - text
             SaveImportSetting(isIns, sCode, "Auto Add Party", ChkAutoAddParty.CheckState, 5)                               'Auto Add Party - boolean 0,1,2

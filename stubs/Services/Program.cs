@@ -40,6 +40,7 @@ namespace Stubs
                 { "bank", new BankGateway(setting("bank.accounts")) },
                 { "dbsettings", new DbSettings(setting("db.user"), setting("db.password"), setting("db.server"), setting("db.api")) },
                 { "eway", new EWayBill() },
+                { "weborders", new WebOrders(setting("weborders.file")) },
             };
             listener = new HttpListener();
             listener.Prefixes.Add("http://127.0.0.1:" + port + "/");

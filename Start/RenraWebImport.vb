@@ -1,0 +1,38 @@
+' 005's import from web (R2): the import dialog in web mode (ObvezaImportEntryFromExcel.ImportFromAPI)
+' as the accounting program opens it, given the web shop's order and callback addresses.
+Imports System.Globalization
+
+Module RenraWebImport
+    ' webimport <data dir> download=<orders url> [callback=<url, #RecID# for the record>] [company=<id>]
+    ' [firm=1] [year=1] [type=SalesInvoice]: the databases as for import; then the vouchers saved
+    ' with a web record and their receipt journals.
+    Function Run(rest As String()) As Integer
+        If rest.Length < 2 Then
+            Console.WriteLine("usage: webimport <data dir> download=<url> [callback=<url with #RecID#>] [company=<id>] [firm=1] [year=1] [type=SalesInvoice]")
+            Return 1
+        End If
+        Dim a = rest.Skip(1).Select(Function(s) s.Split({"="c}, 2)).Where(Function(kv) kv.Length = 2).ToDictionary(Function(kv) kv(0).ToLowerInvariant(), Function(kv) kv(1))
+        Dim v = Function(k As String, d As String) If(a.ContainsKey(k), a(k), d)
+        ' the program's dates are Indian (dd/MM/yyyy), also on the dialog's worker threads
+        CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("en-IN") : Threading.Thread.CurrentThread.CurrentCulture = CultureInfo.DefaultThreadCurrentCulture
+        Dim firm = CInt(v("firm", "1")), year = CInt(v("year", "1"))
+        Dim jet = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.GetFullPath(rest(0)) & "\Firm" & firm
+        Dim dialog As New RenraVo.ObvezaImportEntryFromExcel
+        dialog.ConnectionStringFirm = jet & "\Firm" & firm & ".mdb;Persist Security Info=False"
+        dialog.ConnectionStringYear = jet & "\Yr" & year & "\WinAcc" & year & ".mdb;Persist Security Info=False"
+        dialog.FirmNumber = firm
+        dialog.YearNumber = year
+        dialog.ImpType = [Enum].Parse(GetType(RenraVo.ObvezaImport.ImportType), v("type", "SalesInvoice"), True)
+        dialog.APIToDownloadData = v("download", "")
+        dialog.APIToCallBack = v("callback", "")
+        dialog.APICallerCompanyID = v("company", "")
+        dialog.ImportFromAPI()
+        Console.WriteLine("RetValCol99: " & dialog.RetValCol99)
+        Dim db As New RenraVo.DataAccess.DBHelper(jet & "\Yr" & year & "\WinAcc" & year & ".mdb", "System.Data.OleDb")
+        For Each r As DataRow In db.ExecuteDataTable("Select W.ColWebRecID, W.ColWebComID, V.Col99, V.Col97, V.Col94, J.Col99 As Rcpt, J.Col94 As RcptAmt, J.Col96 As RcptAcc, J.Col25 " &
+                "From (WaT51 V Inner Join WaT51_2 W On V.Col99 = W.Col99) Left Join WaT51 J On J.Col55 = V.Col99 And J.Col45 = 'Jrnl' Where W.ColWebRecID <> '' Order By V.Co99").Rows
+            Console.WriteLine("record {0} ({1}): {2} {3} amount {4}; receipt {5} {6} to {7}: {8}", r.ItemArray)
+        Next
+        Return 0
+    End Function
+End Module
