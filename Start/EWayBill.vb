@@ -20,7 +20,7 @@ Module EWayBillVerbs
     ' ewayvehicle [json=<vehicle .json>], ewaypdf pdf=<file> [page=], ewaydetail; each takes
     ' gstin=, dongle=, user=, password=, ewbno=.
     Function Online(verb As String, rest As String()) As Integer
-        Dim a = rest.Select(Function(s) s.Split({"="c}, 2)).Where(Function(kv) kv.Length = 2).ToDictionary(Function(kv) kv(0).ToLowerInvariant(), Function(kv) kv(1))
+        Dim a = Options(rest)
         Dim v = Function(k As String) If(a.ContainsKey(k), a(k), "")
         Dim w As New eWayBillOnline With {.GSTIN = v("gstin"), .DongleID = v("dongle"), .eWayUserID = v("user"), .eWayPassword = v("password"),
             .EwayBillNumber = v("ewbno"), .PdfPage = CInt(Val(v("page"))), .DownloadPath = If(v("pdf") = "", "", Path.GetFullPath(v("pdf"))),

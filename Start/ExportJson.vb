@@ -1,7 +1,6 @@
 ' Verbs of part 004 (ExportJSON): the GSTR-2A grid and the ADO recordset bridge.
 Imports ADODB
 Imports ExportJSON
-Imports Microsoft.VisualBasic.FileIO
 
 Module ExportJsonVerbs
     ' gstr2a <file.json>: prints the 13-column grid JsonToTable.SaveJson makes of a GSTR-2A file.
@@ -30,16 +29,7 @@ Module ExportJsonVerbs
             Console.WriteLine("usage: recordset <file.csv> [key=Col] [add=v1,v2,..] [set=N:Col=Value] [del=N]")
             Return 1
         End If
-        Dim table As New DataTable(Path.GetFileNameWithoutExtension(rest(0)))
-        Using p As New TextFieldParser(rest(0))
-            p.SetDelimiters(",")
-            For Each name In p.ReadFields()
-                table.Columns.Add(name)
-            Next
-            While Not p.EndOfData
-                table.Rows.Add(p.ReadFields())
-            End While
-        End Using
+        Dim table = ReadCsv(rest(0), Path.GetFileNameWithoutExtension(rest(0)))
         Dim rs = RecordsetBridge.ConvertDataTableToRecordset(table)
         ' What a provider sets: the base table's name.
         rs.Fields(0).Properties("BASETABLENAME").Value = table.TableName

@@ -1,6 +1,5 @@
 ' A workbook for 005's import dialog (R1), written by 005's own Export (R5) as the dialog's
 ' "Sample File" and "Export To Excel" write theirs.
-Imports Microsoft.VisualBasic.FileIO
 
 Module ImportWorkbook
     ' xls <file.csv> <file.xls>: the CSV's first line gives the column names (e.g. those of the
@@ -10,15 +9,7 @@ Module ImportWorkbook
             Console.WriteLine("usage: xls <file.csv> <file.xls>")
             Return 1
         End If
-        Dim table As New DataTable("Sheet1")
-        Using csv As New TextFieldParser(rest(0)) With {.TextFieldType = FieldType.Delimited, .Delimiters = {","}}
-            For Each name In csv.ReadFields()
-                table.Columns.Add(name)
-            Next
-            While Not csv.EndOfData
-                table.Rows.Add(csv.ReadFields())
-            End While
-        End Using
+        Dim table = ReadCsv(rest(0), "Sheet1")
         Call New RenraVo.Export("Win").ExportDetails(table, RenraVo.Export.ExportFormat.Excel, rest(1))
         Console.WriteLine("{0}: {1} rows", rest(1), table.Rows.Count)
         Return 0

@@ -37,4 +37,30 @@ Module Program
         End Try
         Return 0
     End Function
+
+    ' A verb's key=value arguments, keys in lower case.
+    Function Options(args As IEnumerable(Of String)) As Dictionary(Of String, String)
+        Return args.Select(Function(s) s.Split({"="c}, 2)).Where(Function(kv) kv.Length = 2).ToDictionary(Function(kv) kv(0).ToLowerInvariant(), Function(kv) kv(1))
+    End Function
+
+    ' The program runs as an Indian user's: dd/MM/yyyy dates, also on the dialogs' worker threads.
+    Sub UseIndianDates()
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("en-IN")
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
+    End Sub
+
+    ' A CSV file whose first line names the columns, as a table.
+    Function ReadCsv(file As String, tableName As String) As DataTable
+        Dim table As New DataTable(tableName)
+        Using p As New FileIO.TextFieldParser(file)
+            p.SetDelimiters(",")
+            For Each name In p.ReadFields()
+                table.Columns.Add(name)
+            Next
+            While Not p.EndOfData
+                table.Rows.Add(p.ReadFields())
+            End While
+        End Using
+        Return table
+    End Function
 End Module

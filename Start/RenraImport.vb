@@ -11,8 +11,7 @@ Module RenraImport
         Dim firm = If(rest.Length > 1, CInt(rest(1)), 1)
         Dim year = If(rest.Length > 2, CInt(rest(2)), 1)
         Dim jet = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dir & "\Firm" & firm
-        ' The program runs as an Indian user's: dd/MM/yyyy dates, also on the dialog's worker threads.
-        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("en-IN") : Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
+        UseIndianDates()
         Dim dialog As New RenraVo.ObvezaImportEntryFromExcel
         dialog.ConnectionStringFirm = jet & "\Firm" & firm & ".mdb;Persist Security Info=False"
         dialog.ConnectionStringYear = jet & "\Yr" & year & "\WinAcc" & year & ".mdb;Persist Security Info=False"

@@ -3,7 +3,7 @@ Module RenraMail
     ' mail key=value...: from, password, to (comma list), cc, bcc, replyto, name (display name),
     ' subject, body (HTML), attach (comma list of files), logo (image file), host, port, ssl.
     Function Run(rest As String()) As Integer
-        Dim a = rest.Select(Function(s) s.Split({"="c}, 2)).Where(Function(kv) kv.Length = 2).ToDictionary(Function(kv) kv(0).ToLowerInvariant(), Function(kv) kv(1))
+        Dim a = Options(rest)
         Dim v = Function(k As String, d As String) If(a.ContainsKey(k), a(k), d)
         Dim m As New RenraVo.ObvezaMail With {
             .From = v("from", ""), .Password = v("password", ""), .DisplayName = v("name", ""),

@@ -11,7 +11,7 @@ Module RenraPrint
             Console.WriteLine("usage: printgrid <database.mdb> <table> [header=..] [lines=..] [date=true] [selected=N-M]")
             Return 1
         End If
-        Dim a = rest.Skip(2).Select(Function(s) s.Split({"="c}, 2)).Where(Function(kv) kv.Length = 2).ToDictionary(Function(kv) kv(0).ToLowerInvariant(), Function(kv) kv(1))
+        Dim a = Options(rest.Skip(2))
         Dim db As New RenraVo.DataAccess.DBHelper("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.GetFullPath(rest(0)) & ";Persist Security Info=False", "System.Data.OleDb")
         Dim table = db.ExecuteDataTable("SELECT * FROM " & rest(1))
         Console.WriteLine(table.Rows.Count & " rows of " & rest(1))

@@ -1,6 +1,5 @@
 ' 005's import from web (R2): the import dialog in web mode (ObvezaImportEntryFromExcel.ImportFromAPI)
 ' as the accounting program opens it, given the web shop's order and callback addresses.
-Imports System.Globalization
 
 Module RenraWebImport
     ' webimport <data dir> download=<orders url> [callback=<url, #RecID# for the record>] [company=<id>]
@@ -11,10 +10,9 @@ Module RenraWebImport
             Console.WriteLine("usage: webimport <data dir> download=<url> [callback=<url with #RecID#>] [company=<id>] [firm=1] [year=1] [type=SalesInvoice]")
             Return 1
         End If
-        Dim a = rest.Skip(1).Select(Function(s) s.Split({"="c}, 2)).Where(Function(kv) kv.Length = 2).ToDictionary(Function(kv) kv(0).ToLowerInvariant(), Function(kv) kv(1))
+        Dim a = Options(rest.Skip(1))
         Dim v = Function(k As String, d As String) If(a.ContainsKey(k), a(k), d)
-        ' the program's dates are Indian (dd/MM/yyyy), also on the dialog's worker threads
-        CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("en-IN") : Threading.Thread.CurrentThread.CurrentCulture = CultureInfo.DefaultThreadCurrentCulture
+        UseIndianDates()
         Dim firm = CInt(v("firm", "1")), year = CInt(v("year", "1"))
         Dim jet = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.GetFullPath(rest(0)) & "\Firm" & firm
         Dim dialog As New RenraVo.ObvezaImportEntryFromExcel
