@@ -7,13 +7,7 @@ Public Class CopyFirmTests
 
     ' Firm 1 with years 1 and 2 (db/make.sh) and db/CopyFirm.sql's rows in year 2.
     Private Shared Function MakeFirm() As String
-        Dim dir = Path.Combine(Path.GetTempPath(), "copyfirm" & Guid.NewGuid().ToString("N"))
-        Dim db = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../005_RenraVo/db"))
-        Using p = Process.Start(New ProcessStartInfo("bash", "-c ""bash make.sh " & dir & " 1 1 2 && sqlite3 " & dir & "/Firm1/Yr2/WinAcc2.mdb < CopyFirm.sql""") With {.WorkingDirectory = db, .UseShellExecute = False})
-            p.WaitForExit()
-            Assert.Equal(0, p.ExitCode)
-        End Using
-        Return dir
+        Return MakeDatabases("copyfirm", "1 2", "CopyFirm.sql", 2)
     End Function
 
     ' The dialog as the program opens it; once shown, the boxes are set and the copy that Save

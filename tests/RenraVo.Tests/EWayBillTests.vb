@@ -17,17 +17,9 @@ End Class
 Public Class EWayBillTests
     Implements IClassFixture(Of EWayBillService), IDisposable
 
-    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "eway" & Guid.NewGuid().ToString("N"))
-    Private Const Refusal As String = "Internal Server Error" & vbNewLine & "Contact Your Software Vendor"
-
     ' Firm 1, year 1 (db/make.sh) holding db/EWayBills.sql's bills.
-    Public Sub New()
-        Dim db = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../005_RenraVo/db"))
-        Using p = Process.Start(New ProcessStartInfo("bash", "-c ""bash make.sh " & dir & " && sqlite3 " & dir & "/Firm1/Yr1/WinAcc1.mdb < EWayBills.sql""") With {.WorkingDirectory = db, .UseShellExecute = False})
-            p.WaitForExit()
-            Assert.Equal(0, p.ExitCode)
-        End Using
-    End Sub
+    Private ReadOnly dir As String = MakeDatabases("eway", script:="EWayBills.sql")
+    Private Const Refusal As String = "Internal Server Error" & vbNewLine & "Contact Your Software Vendor"
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(dir, True)

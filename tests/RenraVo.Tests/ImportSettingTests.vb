@@ -9,16 +9,8 @@ Imports RenraVo.DataAccess
 <Collection("Import dialog")>
 Public Class ImportSettingTests
 
-    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "impset" & Guid.NewGuid().ToString("N"))
-
     ' Firm 1, year 1 as db/make.sh makes them.
-    Public Sub New()
-        Dim db = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../005_RenraVo/db"))
-        Using p = Process.Start(New ProcessStartInfo("bash", "make.sh " & dir) With {.WorkingDirectory = db, .UseShellExecute = False})
-            p.WaitForExit()
-            Assert.Equal(0, p.ExitCode)
-        End Using
-    End Sub
+    Private ReadOnly dir As String = MakeDatabases("impset")
 
     Private Function Firm() As DBHelper
         Return New DBHelper("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dir & "/Firm1/Firm1.mdb", "System.Data.OleDb")

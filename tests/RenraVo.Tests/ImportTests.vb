@@ -13,7 +13,7 @@ Imports Kind = RenraVo.ObvezaImport.ImportType
 Public Class ImportTests
     Implements IDisposable
 
-    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "imp" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly dir As String = MakeDatabases("imp")
     Private ReadOnly culture As CultureInfo = CultureInfo.DefaultThreadCurrentCulture
     Private Const Hidden = BindingFlags.NonPublic Or BindingFlags.Instance
     Private Const Patil = "Patil Hardware|Pune|27AAFPP4321K1Z9|Maharashtra", Shah = "Shah Electricals|Ahmedabad|24AABCS5678B1Z2|Gujarat"
@@ -21,8 +21,6 @@ Public Class ImportTests
     Private Const Loaded = "Excel Data Loaded Successfully", Saved = "Data Saved Run Tools -> Reposting -> Reposting.", Errors = "Some Error Found Check Error Column"
 
     Public Sub New()
-        Process.Start(New ProcessStartInfo("bash", "make.sh " & dir) With {.UseShellExecute = False,
-            .WorkingDirectory = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../005_RenraVo/db")}).WaitForExit()
         CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("en-IN")
         Threading.Thread.CurrentThread.CurrentCulture = CultureInfo.DefaultThreadCurrentCulture
     End Sub

@@ -17,17 +17,12 @@ Public Class WebImportTests
     Implements IDisposable
 
     Private Const Url As String = "http://127.0.0.1:18007/weborders/"
-    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "webimp" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly dir As String = MakeDatabases("webimp")
     Private ReadOnly culture As CultureInfo = CultureInfo.DefaultThreadCurrentCulture
 
     ' Firm 1, year 1 (db/make.sh) and the web order stand-in serving db/WebOrders.json's two orders.
     Public Sub New()
-        Dim db = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../005_RenraVo/db"))
-        Using p = Process.Start(New ProcessStartInfo("bash", "make.sh " & dir) With {.WorkingDirectory = db, .UseShellExecute = False})
-            p.WaitForExit()
-            Assert.Equal(0, p.ExitCode)
-        End Using
-        File.Copy(db & "/WebOrders.json", dir & "/orders.json")
+        File.Copy(DbFolder & "/WebOrders.json", dir & "/orders.json")
         CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("en-IN")
         Stubs.Program.Start(18007, "weborders.file=" & dir & "/orders.json")
     End Sub
