@@ -98,7 +98,7 @@ Public Class ImportTests
                                     Catch ex As Exception
                                         failure = ex
                                     End Try
-                                    f.Close()
+                                    f.DialogResult = DialogResult.Cancel
                                 End Sub
             AddHandler Application.Idle, idle
             Try

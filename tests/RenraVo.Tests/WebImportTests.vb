@@ -51,7 +51,7 @@ Public Class WebImportTests
                                    End Sub
         AddHandler f.Shown, Sub()
                                 steps()
-                                If f.DialogResult = DialogResult.None Then f.Close()
+                                If f.DialogResult = DialogResult.None Then f.DialogResult = DialogResult.Cancel
                             End Sub
         Dim c = Threading.Thread.CurrentThread.CurrentCulture
         AddHandler Application.Idle, idle
