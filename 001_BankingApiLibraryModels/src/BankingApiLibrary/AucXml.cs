@@ -12,6 +12,10 @@ namespace BankingApiLibrary
     {
         protected string baseUrl = System.Configuration.ConfigurationManager.AppSettings["BankApiBaseUrl"] ?? @"https://www.bankgateway.example/api/";
         protected string tokenValue = "YOUR_API_TOKEN";
+        // WebClient's private field holding the last response: m_WebResponse in .NET Framework, _webResponse in Mono.
+        protected static readonly System.Reflection.FieldInfo webResponseField =
+            typeof(WebClient).GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ??
+            typeof(WebClient).GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
     }
 
     [ClassInterface(ClassInterfaceType.AutoDual)]
@@ -31,7 +35,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = webResponseField;
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -90,7 +94,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = webResponseField;
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -126,7 +130,7 @@ namespace BankingApiLibrary
             HttpWebResponse response;
             var result = client.UploadValues(url, "POST", client.QueryString);
             var resultString = Encoding.UTF8.GetString(result);
-            var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+            var fieldInfo = webResponseField;
             response = fieldInfo.GetValue(client) as HttpWebResponse;
             if (response != null)
             {
@@ -160,7 +164,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = webResponseField;
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -242,7 +246,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = webResponseField;
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -283,7 +287,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = webResponseField;
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -324,7 +328,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = webResponseField;
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -364,7 +368,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = webResponseField;
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
@@ -406,7 +410,7 @@ namespace BankingApiLibrary
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = client.GetType().GetField("m_WebResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic) ?? client.GetType().GetField("_webResponse", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var fieldInfo = webResponseField;
                 response = fieldInfo.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
