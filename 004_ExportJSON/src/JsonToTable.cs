@@ -64,8 +64,7 @@ namespace ExportJSON
                     {
                         string inum = obj.b2b[i].inv[j].inum.ToString();
                         string idt = obj.b2b[i].inv[j].idt.ToString();
-                        // val is deserialized as a float, so large invoice amounts lose precision,
-                        // and ToString formats them using the current culture.
+                        // ToString formats val using the current culture.
                         string val1 = obj.b2b[i].inv[j].val.ToString();
                         string pos = obj.b2b[i].inv[j].pos.ToString();
                         string rchrg = obj.b2b[i].inv[j].rchrg.ToString();
@@ -156,7 +155,7 @@ namespace ExportJSON
     public class Inv
     {
         private Itm[] _itms;
-        private float _val;
+        private decimal _val;
         private string _inv_typ;
         private string _flag;
         private string _pos;
@@ -172,7 +171,7 @@ namespace ExportJSON
             get { return _itms; }
             set { _itms = value; }
         }
-        public float val
+        public decimal val
         {
             get { return _val; }
             set { _val = value; }
@@ -284,39 +283,39 @@ namespace ExportJSON
 
     public class Itm_Det
     {
-        private float _samt;
-        private float _csamt;
-        private float _rt;
-        private float _txval;
-        private float _camt;
-        private float _iamt;
+        private decimal _samt;
+        private decimal _csamt;
+        private decimal _rt;
+        private decimal _txval;
+        private decimal _camt;
+        private decimal _iamt;
 
-        public float samt
+        public decimal samt
         {
             get { return _samt; }
             set { _samt = value; }
         }
-        public float csamt
+        public decimal csamt
         {
             get { return _csamt; }
             set { _csamt = value; }
         }
-        public float rt
+        public decimal rt
         {
             get { return _rt; }
             set { _rt = value; }
         }
-        public float txval
+        public decimal txval
         {
             get { return _txval; }
             set { _txval = value; }
         }
-        public float camt
+        public decimal camt
         {
             get { return _camt; }
             set { _camt = value; }
         }
-        public float iamt
+        public decimal iamt
         {
             get { return _iamt; }
             set { _iamt = value; }

@@ -6,7 +6,7 @@ USE kuber_erp_maindb;
 CREATE TABLE IF NOT EXISTS prodmaster (
   ColID INT NOT NULL, d_id INT NOT NULL, firm_id INT NOT NULL,
   ColName VARCHAR(100), ColGrpID INT, ColGrpName VARCHAR(100), ColCatID INT, ColCatName VARCHAR(100),
-  ColTypID INT, ColTypName VARCHAR(100), ColSalRate DECIMAL(18,2), ColOpStk DECIMAL(18,3), status INT,
+  ColTypID INT, ColTypName VARCHAR(100), ColSalRate DECIMAL(18,3), ColOpStk DECIMAL(18,3), status INT,
   CreatedDateTime DATETIME, ModifiedDateTime DATETIME, IsSync INT
 );
 

@@ -92,13 +92,14 @@ public class SyncTests : IDisposable
     [Fact]
     public void UploadProductLeavesInactiveOutAndSendsTheSalesRateOnlyWhenAsked()
     {
+        Sqlite(year, "UPDATE WaM20 SET Col93 = 12345.675, Col80 = 10000.125 WHERE Col99 = 1;");
         ClsPubs.UploadProduct(true);
         var rows = Rows(Mine("prodmaster", "ColID, ColName, ColSalRate, ColGrpName, ColOpStk, status, IsSync")).Rows;
         Assert.Equal(2, rows.Count);
         Assert.Equal("Baker's Flour", rows[1]["ColName"]);
-        Assert.Equal(new object[] { 1, "Sugar 1kg", 45.5m, "Grocery", 100m, 2, 0 }, rows[0].ItemArray);
+        Assert.Equal(new object[] { 1, "Sugar 1kg", 12345.675m, "Grocery", 10000.125m, 2, 0 }, rows[0].ItemArray);
         ClsPubs.UploadProduct(false);
-        Assert.Equal(new[] { "0.00", "0.00" }, Column(Mine("prodmaster", "ColSalRate")));
+        Assert.Equal(new[] { "0.000", "0.000" }, Column(Mine("prodmaster", "ColSalRate")));
     }
 
     [Fact]
@@ -116,11 +117,12 @@ public class SyncTests : IDisposable
     [Fact]
     public void UploadPartyReplacesTheFirmsParties()
     {
+        Sqlite(year, "UPDATE WaM02 SET Col80 = 123456.78 WHERE Col99 = 101;");
         Within(ClsPubs.UploadParty);
         Within(ClsPubs.UploadParty);
         var rows = Rows(Mine("partymaster", "ColID, ColName, ColAddress, ColCityName, ColMobNo, ColOpBal, ColAccType")).Rows;
         Assert.Equal(2, rows.Count);
-        Assert.Equal(new object[] { 101, "Shree Traders", "12 Main Road Camp Pune", "Pune", "9811111111", 1500m, "PR" }, rows[0].ItemArray);
+        Assert.Equal(new object[] { 101, "Shree Traders", "12 Main Road Camp Pune", "Pune", "9811111111", 123456.78m, "PR" }, rows[0].ItemArray);
         Assert.Equal("O'Brien Stores", rows[1]["ColName"]);
     }
 
@@ -192,6 +194,8 @@ public class SyncTests : IDisposable
     [Fact]
     public void GridSearchFiltersTextNumberAndDateColumns()
     {
+        var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+        System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("en-IN");   // the program runs as an Indian user's
         var dt = new DataTable();
         dt.Columns.Add("ColName", typeof(string));
         dt.Columns.Add("ColRate", typeof(double));
@@ -217,10 +221,11 @@ public class SyncTests : IDisposable
             Assert.Equal(new[] { "Sugar", "Salt 3" }, shown());
             ClsCommon.SearchInGrid(dgv, "45.5");
             Assert.Equal(new[] { "Sugar" }, shown());
-            ClsCommon.SearchInGrid(dgv, "13/02/2024");
-            Assert.Equal(new[] { "Sugar" }, shown());
+            Assert.Equal("01/03/2024", ClsCommon.SearchInGrid(dgv, "01/03/2024"));
+            Assert.Equal(new[] { "Salt 3" }, shown());
             Assert.Equal("", ClsCommon.SearchInGrid(dgv, ""));
             Assert.Equal(2, shown().Length);
         }
+        System.Threading.Thread.CurrentThread.CurrentCulture = culture;
     }
 }

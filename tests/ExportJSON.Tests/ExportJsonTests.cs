@@ -21,23 +21,23 @@ public class ExportJsonTests
         return "{\"num\":1,\"itm_det\":{\"rt\":" + rt + ",\"txval\":" + tx + ",\"iamt\":" + i + ",\"camt\":" + c + ",\"samt\":" + s + ",\"csamt\":" + cs + "}}";
     }
 
-    static string Inv(string no, string itms)
+    static string Inv(string no, string val, string itms)
     {
-        return "{\"inum\":\"" + no + "\",\"idt\":\"01-03-2019\",\"val\":1180,\"pos\":\"27\",\"rchrg\":\"N\",\"inv_typ\":\"R\",\"itms\":[" + itms + "]}";
+        return "{\"inum\":\"" + no + "\",\"idt\":\"01-03-2019\",\"val\":" + val + ",\"pos\":\"27\",\"rchrg\":\"N\",\"inv_typ\":\"R\",\"itms\":[" + itms + "]}";
     }
 
     [Fact]
     public void SaveJsonGivesOneRowPerItemWithTaxesInTheirColumns()
     {
-        string json = "{\"b2b\":[{\"ctin\":\"27AAA\",\"inv\":[" + Inv("A1", Itm("18", "1000", "0", "90", "91", "0") + "," + Itm("5", "200", "0", "5", "5", "0")) + "," + Inv("A2", Itm("12", "100", "0", "6", "6", "0")) + "]},"
-            + "{\"ctin\":\"29BBB\",\"inv\":[" + Inv("B1", Itm("0.25", "2000.5", "360.5", "0", "0", "7")) + "]}]}";
+        string json = "{\"b2b\":[{\"ctin\":\"27AAA\",\"inv\":[" + Inv("A1", "1180", Itm("18", "1000", "0", "90", "91", "0") + "," + Itm("5", "200", "0", "5", "5", "0")) + "," + Inv("A2", "1180", Itm("12", "100", "0", "6", "6", "0")) + "]},"
+            + "{\"ctin\":\"29BBB\",\"inv\":[" + Inv("B1", "1234567.89", Itm("0.25", "1046243.97", "188323.92", "0", "0", "7")) + "]}]}";
         string[,] grid = new JsonToTable().SaveJson(Write(json));
         Assert.Equal(4, grid.GetLength(0));
         Assert.Equal(13, grid.GetLength(1));
         Assert.Equal(new[] { "27AAA", "A1", "01-03-2019", "1180", "27", "N", "R", "18", "1000", "0", "90", "91", "0" },
             Enumerable.Range(0, 13).Select(j => grid[0, j]));
-        Assert.Equal(new[] { "29BBB", "B1", "0.25", "2000.5", "360.5", "0", "0", "7" },
-            new[] { 0, 1, 7, 8, 9, 10, 11, 12 }.Select(j => grid[3, j]));
+        Assert.Equal(new[] { "29BBB", "B1", "1234567.89", "0.25", "1046243.97", "188323.92", "0", "0", "7" },
+            new[] { 0, 1, 3, 7, 8, 9, 10, 11, 12 }.Select(j => grid[3, j]));
     }
 
     [Theory]
