@@ -11,6 +11,7 @@ Module CopyFirmVerbs
             Console.WriteLine("usage: " & verb & " <working path> <firm number> <firm name> [database type]")
             Return 1
         End If
+        UseIndianDates()
         Dim form As New RenraVo.ObvezaCopyFirm
         Dim c As RenraVo.IObvezaCopyFirm = form
         c.WorkingPath = Path.GetFullPath(rest(0))

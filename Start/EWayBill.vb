@@ -31,10 +31,13 @@ Module EWayBillVerbs
                 w.DatabaseConnectionStringFirm = Jet(v("firm"))
                 w.DatabaseConnectionStringYear = Jet(v("year"))
                 If v("where") <> "" Then w.WhereCondition = v("where")
+                ' a bill already made opens the eWayBillHandle dialog, which shows its dates as the Indian user's;
+                ' a new bill's upload file keeps the dates it is written with
+                Dim made = New RenraVo.DataAccess.DBHelper(w.DatabaseConnectionStringYear, "System.Data.OleDb").ExecuteScalar("Select ColeWayBillNo From WaeWayBill Where " & w.WhereCondition)
+                If made & "" <> "" Then UseIndianDates()
                 ' the dialog's buttons end at the refusal: shown as the accounting program shows an error
                 AddHandler Windows.Forms.Application.ThreadException, AddressOf ShowError
                 w.ProcesseWayBill()
-                GC.Collect() : GC.WaitForPendingFinalizers()   ' Mono: let the message boxes' forms go while their owner can still lay out
                 Console.WriteLine("done")
             Case "ewaygenerate"
                 If json = "" Then

@@ -12,6 +12,7 @@ Module RenraPrint
             Return 1
         End If
         Dim a = Options(rest.Skip(2))
+        UseIndianDates()
         Dim db As New RenraVo.DataAccess.DBHelper("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.GetFullPath(rest(0)) & ";Persist Security Info=False", "System.Data.OleDb")
         Dim table = db.ExecuteDataTable("SELECT * FROM " & rest(1))
         Console.WriteLine(table.Rows.Count & " rows of " & rest(1))

@@ -165,6 +165,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                     ' by the row's record ID. An exception ends the loop and is ignored, and the
                     ' import stays saved.
                     For i As Integer = 0 To RowCount - 1
+                        If GrdDisplay("ColSel", GrdDisplay.Rows(i).Index).Value = "" Then Continue For
                         Dim client = New System.Net.WebClient()
                         Dim response As Object = client.UploadValues(_APIToCallBack.Replace("#RecID#", GrdDisplay("ColRecordID", GrdDisplay.Rows(i).Index).Value), "POST", client.QueryString)
                     Next

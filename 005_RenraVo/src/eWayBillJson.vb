@@ -90,6 +90,7 @@ Public Class eWayBillJson
         Try
             _DBHelper = New DataAccess.DBHelper(_DatabaseConnectionString, "System.Data.OleDb")
             dtMain = _DBHelper.ExecuteDataTable("Select * From WaeWayBill Where " & _WhereCondition & " ")
+            Call ValidateData()
 
             Dim selectedColumns As String() = New String() {"ColCode", "ColSupplyType", "ColSubType", "ColDocType", "ColDocNo", "ColDocDate", _
                  "ColFromOtherPartyName", "ColCGSTAmount", "ColSGSTAmount", "ColIGSTAmount", "ColCessAmount", "ColFromGSTIN", "ColFromAddress1", "ColFromAddress2", "ColFromPlace", "ColFromPinCode", _

@@ -541,6 +541,7 @@ Imports RenraVo.DataAccess
 
         'Show Form.
         objForm.ShowDialog()
+        objForm.Dispose()
         Return True
     End Function
 

@@ -59,6 +59,12 @@ Public Class EWayBillTests
         b2 = Bills(0, 3, False)(1)
         Assert.Equal(12.345D, CDec(b2("itemList")(0)("quantity")))
         Assert.Equal({9877D, 1778D, 18D}, {b2("totalValue"), b2("igstValue"), b2("itemList")(0)("igstRate")}.Select(Function(v) CDec(v)))
+
+        ' a bill without the party's pincode is refused, and no file is written
+        File.Delete(dir & "/bills.json")
+        Call New DBHelper(Year, "System.Data.OleDb").ExecuteNonQuery("Update WaeWayBill Set ColToPinCode = Null Where ColCode = 'SL2'")
+        Assert.Equal("004 Party Pincode Is Blank Not Allowed.", Assert.Throws(Of Exception)(Function() Bills()).Message)
+        Assert.False(File.Exists(dir & "/bills.json"))
     End Sub
 
     <Fact>
@@ -76,13 +82,14 @@ Public Class EWayBillTests
 
     <Fact>
     Public Sub MadeBillOpensTheFilledDialogWhoseButtonsStopAtTheRefusal()
-        Dim shown As String = Nothing, cancel As String = Nothing
+        Dim shown As String = Nothing, cancel As String = Nothing, dialog As Form = Nothing
         ' ticks in the dialog's own message loop once it is shown
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub(s, e)
                                    Dim f = Application.OpenForms.OfType(Of RenraVo.eWayBillHandle)().FirstOrDefault()
                                    If f Is Nothing OrElse Not f.Visible Then Return
                                    timer.Stop()
+                                   dialog = f
                                    shown = String.Join("|", f.TxtPrName.Text, f.TxteWayBillNo.Text, f.TxtInvoiceNo.Text, f.TxteWayBillDate.Text, f.GSTIN, f.eWayUserID)
                                    Try
                                        f.BtnCancel.PerformClick()
@@ -95,6 +102,8 @@ Public Class EWayBillTests
         Online("ColCode = 'SL3'").ProcesseWayBill()
         Assert.Equal("Sai Agencies|331000123456|INV/3|14/01/2025 11:15:00 AM|27AAACR1234A1Z5|renra_ewb", shown)
         Assert.Equal(Refusal, cancel)
+        ' disposed once closed: left to Mono's finalizer, it lets go of the message boxes it owns by laying out controls whose fonts are freed, and the process ends
+        Assert.True(dialog.IsDisposed)
     End Sub
 
 End Class

@@ -112,8 +112,8 @@ Public Class WebImportTests
         Assert.Equal({"Data Saved Run Tools -> Reposting -> Reposting."}, Import())
         Assert.Equal({"R1003|SHOP1|SDC5|590|JRJ6|590|WPayTM|Five Hundred Ninety Only"}, Saved().Skip(2))
         Assert.Equal("A1|P1|H1", String.Join("|", Year.ExecuteDataTable("Select T.Col95, L.Col96, P.ColHSNCodeCol99 From (WaT51 T Inner Join WaT52 L On T.Col99 = L.Col99) Inner Join WaM20 P On L.Col96 = P.Col99 Where T.Col99 = 'SDC5'").Rows(0).ItemArray))
-        ' the refused records are reported again: once by the duplicate check, again after the save
-        Assert.Equal({"R1001x5", "R1002x3", "R1003x1"}, Callbacks())
+        ' the refused records are reported again by the duplicate check, but not after the save, which left them out
+        Assert.Equal({"R1001x3", "R1002x2", "R1003x1"}, Callbacks())
     End Sub
 
     <Fact>
