@@ -85,6 +85,10 @@ Partial Public Class ObvezaImportEntryFromExcel
         GrdDisplay.Columns("ColPrCategoryCode").Visible = False
         GrdDisplay.Columns("ColExpLessX").Visible = False
         GrdDisplay.Columns("ColExpAddX").Visible = False
+        'Hidden columns at their narrowest: Mono's grid counts their widths when it scrolls, so the last columns could not be reached
+        For Each Col As DataGridViewColumn In GrdDisplay.Columns
+            If Not Col.Visible Then Col.Width = Col.MinimumWidth
+        Next
     End Sub
     Private Sub DisplayExcel(ByVal sender As Object, ByVal e As RenraVo.Wait.WaitWindowEventArgs)
         Dim ExcelConnection As New OleDb.OleDbConnection(ExcelConnectionString)

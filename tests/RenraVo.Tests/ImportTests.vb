@@ -200,10 +200,16 @@ Public Class ImportTests
         Dim bills = Book(dir & "/purchase.xls", Line("08/01/2025|B-1", Patil, Rod, 10, 50), Line("08/01/2025|B-2", Patil, "Steel Rod|XX|7214|18", 10, 50),
                          Line("08/01/2025|B-3", "Nobody|Pune|27AAFPP4321K1Z9|", Rod, 10, 50), Line("08/01/2025|B-4", Patil, "Steel Rod|ROD12|9999|18", 10, 50),
                          Line("08/01/2025|B-5", Patil, "Steel Rod||7214|18", 10, 50))
-        Dim grid As DataTable = Nothing, marks As New List(Of String), ret As String = Nothing
+        Dim grid As DataTable = Nothing, marks As New List(Of String), ret As String = Nothing, errorsShown As Boolean
         Dim said = Import(Kind.PurchaseInvoice, bills, "P01",
             more:=Sub(f)
                       grid = CType(f.GrdDisplay.DataSource, DataTable).Copy()
+                      ' the scroll bar dragged to its end brings the error column on screen
+                      Dim bar = CType(GetType(DataGridView).GetProperty("HorizontalScrollBar", Hidden).GetValue(f.GrdDisplay), ScrollBar)
+                      bar.Value = bar.Maximum - bar.LargeChange + 1
+                      GetType(ScrollBar).GetMethod("OnScroll", Hidden).Invoke(bar, {New ScrollEventArgs(ScrollEventType.ThumbPosition, bar.Value)})
+                      f.GrdDisplay.Refresh()
+                      errorsShown = f.GrdDisplay.Columns("ColError").Displayed
                       For Each r In {1, 0, 0}
                           f.GrdDisplay.CurrentCell = f.GrdDisplay("ColVouNo", r)
                           GetType(Control).GetMethod("OnKeyDown", Hidden).Invoke(f.GrdDisplay, {New KeyEventArgs(Keys.Space)})
@@ -215,6 +221,7 @@ Public Class ImportTests
         Assert.Equal({"*|", "| Product Not Found", "|Party Not Found", "| HSN Not Found", "|Product Alias is blank can not save entry  Product Not Found"},
                      grid.Rows.Cast(Of DataRow)().Select(Function(r) r("ColSel") & "|" & r("ColError")))
         Assert.Equal({Loaded, Errors, "Entry With Error Can't Import Modify Excel File And Try Again", Saved}, said)
+        Assert.True(errorsShown)
         Assert.Equal({"", "", "*"}, marks)
         Assert.Equal("'PDD1'", ret)
         Assert.Equal({"PDD1|B-1|590"}, Rows("Select Col99, Col97, Col94 From WaT51 Order By Col99"))
