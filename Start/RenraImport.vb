@@ -7,21 +7,24 @@ Module RenraImport
             Console.WriteLine("usage: import <data dir> [firm] [year] [SalesInvoice|PurchaseInvoice|SalesReturn|PurchaseReturn|SalesOrder|PurchaseOrder]")
             Return 1
         End If
-        Dim dir = Path.GetFullPath(rest(0))
-        Dim firm = If(rest.Length > 1, CInt(rest(1)), 1)
-        Dim year = If(rest.Length > 2, CInt(rest(2)), 1)
-        Dim jet = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dir & "\Firm" & firm
-        UseIndianDates()
-        Dim dialog As New RenraVo.ObvezaImportEntryFromExcel
-        dialog.ConnectionStringFirm = jet & "\Firm" & firm & ".mdb;Persist Security Info=False"
-        dialog.ConnectionStringYear = jet & "\Yr" & year & "\WinAcc" & year & ".mdb;Persist Security Info=False"
-        dialog.FirmNumber = firm
-        dialog.YearNumber = year
-        dialog.ImpType = [Enum].Parse(GetType(RenraVo.ObvezaImport.ImportType), If(rest.Length > 3, rest(3), "SalesInvoice"), True)
+        Dim dialog = ImportDialog(rest(0), If(rest.Length > 1, CInt(rest(1)), 1), If(rest.Length > 2, CInt(rest(2)), 1), If(rest.Length > 3, rest(3), "SalesInvoice"))
         dialog.DoShowDialog()
         Console.WriteLine("RetValCol99: " & dialog.RetValCol99)
         ' Disposed, so the message boxes it owned are let go (on Mono their finalizers would lay it out at exit and fail).
         dialog.Dispose()
         Return 0
+    End Function
+
+    ' The connection string of a firm's database under <dir>, or of one of its years'.
+    Function FirmDatabase(dir As String, firm As Integer, Optional year As Integer = 0) As String
+        Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.GetFullPath(dir) & "\Firm" & firm &
+            If(year = 0, "\Firm" & firm, "\Yr" & year & "\WinAcc" & year) & ".mdb;Persist Security Info=False"
+    End Function
+
+    ' The import dialog on a firm and year under <dir>, for an Indian user, as the import verbs open it.
+    Function ImportDialog(dir As String, firm As Integer, year As Integer, type As String) As RenraVo.ObvezaImportEntryFromExcel
+        UseIndianDates()
+        Return New RenraVo.ObvezaImportEntryFromExcel With {.ConnectionStringFirm = FirmDatabase(dir, firm), .ConnectionStringYear = FirmDatabase(dir, firm, year),
+            .FirmNumber = firm, .YearNumber = year, .ImpType = [Enum].Parse(GetType(RenraVo.ObvezaImport.ImportType), type, True)}
     End Function
 End Module

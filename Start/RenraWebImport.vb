@@ -12,21 +12,14 @@ Module RenraWebImport
         End If
         Dim a = Options(rest.Skip(1))
         Dim v = Function(k As String, d As String) If(a.ContainsKey(k), a(k), d)
-        UseIndianDates()
         Dim firm = CInt(v("firm", "1")), year = CInt(v("year", "1"))
-        Dim jet = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.GetFullPath(rest(0)) & "\Firm" & firm
-        Dim dialog As New RenraVo.ObvezaImportEntryFromExcel
-        dialog.ConnectionStringFirm = jet & "\Firm" & firm & ".mdb;Persist Security Info=False"
-        dialog.ConnectionStringYear = jet & "\Yr" & year & "\WinAcc" & year & ".mdb;Persist Security Info=False"
-        dialog.FirmNumber = firm
-        dialog.YearNumber = year
-        dialog.ImpType = [Enum].Parse(GetType(RenraVo.ObvezaImport.ImportType), v("type", "SalesInvoice"), True)
+        Dim dialog = ImportDialog(rest(0), firm, year, v("type", "SalesInvoice"))
         dialog.APIToDownloadData = v("download", "")
         dialog.APIToCallBack = v("callback", "")
         dialog.APICallerCompanyID = v("company", "")
         dialog.ImportFromAPI()
         Console.WriteLine("RetValCol99: " & dialog.RetValCol99)
-        Dim db As New RenraVo.DataAccess.DBHelper(jet & "\Yr" & year & "\WinAcc" & year & ".mdb", "System.Data.OleDb")
+        Dim db As New RenraVo.DataAccess.DBHelper(FirmDatabase(rest(0), firm, year), "System.Data.OleDb")
         For Each r As DataRow In db.ExecuteDataTable("Select W.ColWebRecID, W.ColWebComID, V.Col99, V.Col97, V.Col94, J.Col99 As Rcpt, J.Col94 As RcptAmt, J.Col96 As RcptAcc, J.Col25 " &
                 "From (WaT51 V Inner Join WaT51_2 W On V.Col99 = W.Col99) Left Join WaT51 J On J.Col55 = V.Col99 And J.Col45 = 'Jrnl' Where W.ColWebRecID <> '' Order By V.Co99").Rows
             Console.WriteLine("record {0} ({1}): {2} {3} amount {4}; receipt {5} {6} to {7}: {8}", r.ItemArray)
