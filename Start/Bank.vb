@@ -32,7 +32,7 @@ Module Bank
                 Print(otp)
                 If Not otp.Status Then Return 1
                 Console.Write("OTP: ")
-                t.OTP = Double.Parse(Console.ReadLine(), CultureInfo.InvariantCulture)
+                t.OTP = Console.ReadLine()
                 Print(txn.MakeTransaction(t))
             Case "txnstatus"   ' <corpid> <userid> <urn> <uniqueid>
                 Print(txn.TransactionStatus(Payment(a, a(3))))

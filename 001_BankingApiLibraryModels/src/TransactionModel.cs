@@ -16,7 +16,7 @@ namespace BankingApiLibrary.Models
         public double AMOUNT { get; set; }
         public string CURRENCY { get; set; }
         public string TXNTYPE { get; set; }
-        public double OTP { get; set; }
+        public string OTP { get; set; }
         public string PAYEENAME { get; set; }
         public string REMARKS { get; set; }
         public string CUSTOMERINDUCED { get; set; }

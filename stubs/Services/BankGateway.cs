@@ -122,7 +122,7 @@ namespace Stubs
             Need(f, "UNIQUEID");
             if (r == null) return new { Status = false, RESPONSECODE = "1", Message = "User not registered", RESPONSE = "FAILURE" };
             if (payments.ContainsKey(f["UNIQUEID"])) return new { Status = false, RESPONSECODE = "1", Message = "Duplicate UNIQUEID", RESPONSE = "FAILURE" };
-            var otp = random.Next(100000, 1000000).ToString();
+            var otp = random.Next(0, 1000000).ToString("D6");
             otps[f["UNIQUEID"]] = r.User + "|" + otp;
             Console.WriteLine("SMS to " + r.User + ": OTP " + otp + " for " + f["UNIQUEID"]);
             return new { Status = true, RESPONSECODE = "0", Message = "OTP sent to the registered mobile number", RESPONSE = "SUCCESS", Data = new { UNIQUEID = f["UNIQUEID"] } };

@@ -1,7 +1,9 @@
 using System;
 using System.Configuration;
+using System.Globalization;
 using System.Linq;
 using System.Net;
+using System.Threading;
 using BankingApiLibrary;
 using BankingApiLibrary.Models;
 using Stubs;
@@ -40,9 +42,11 @@ namespace BankingApiLibrary.Tests
         TransactionResponseModel Pay(TransactionModel payment)
         {
             transaction.GenerateOTP(payment);
-            payment.OTP = double.Parse(((BankGateway)Program.Services["bank"]).SentOtp(payment.UNIQUEID));
+            payment.OTP = SentOtp(payment);
             return transaction.MakeTransaction(payment);
         }
+
+        static string SentOtp(TransactionModel payment) => ((BankGateway)Program.Services["bank"]).SentOtp(payment.UNIQUEID);
 
         double Balance(RegisterModel user, string account) =>
             transaction.BalanceFetch(new BalanceInqueryModel { CORPID = user.CORPID, USERID = user.USERID, URN = user.URN, ACCOUNTNO = account }).EFFECTIVEBAL;
@@ -100,13 +104,20 @@ namespace BankingApiLibrary.Tests
             double debit = Balance(user, "111"), credit = Balance(user, "222");
             var wrong = Payment(user);
             transaction.GenerateOTP(wrong);
-            wrong.OTP = 1;
+            wrong.OTP = "1";
             Assert.Equal("Invalid OTP", transaction.MakeTransaction(wrong).MESSAGE);
             var paid = Pay(Payment(user, amount: 12.5));
             Assert.Equal("SUCCESS", paid.STATUS);
             Assert.False(string.IsNullOrEmpty(paid.UTRNUMBER));
             Assert.Equal(new[] { debit - 12.5, credit + 12.5 }, new[] { Balance(user, "111"), Balance(user, "222") });
             Assert.Equal("Insufficient balance", Pay(Payment(user, "333", 51)).MESSAGE);
+            // an OTP that begins with 0 is sent as the bank gave it
+            TransactionModel zero = null;
+            for (int i = 0; i < 500 && (zero == null || !SentOtp(zero).StartsWith("0")); i++)
+                transaction.GenerateOTP(zero = Payment(user));
+            zero.OTP = SentOtp(zero);
+            Assert.StartsWith("0", zero.OTP);
+            Assert.Equal("SUCCESS", transaction.MakeTransaction(zero).STATUS);
         }
 
         [Fact]
@@ -136,6 +147,11 @@ namespace BankingApiLibrary.Tests
             var today = Statement(DateTime.Today, DateTime.Today).Record.Single(r => r.TRANSACTIONID == paid.UTRNUMBER);
             Assert.Equal(new object[] { "DR", 3.0 }, new object[] { today.TYPE, today.Amount });
             Assert.Empty(Statement(DateTime.Today.AddDays(-9), DateTime.Today.AddDays(-1)).Record);
+            // the dates keep their MM/dd/yyyy form where the culture writes dates with dots
+            var culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+            try { Assert.Contains(Statement(DateTime.Today, DateTime.Today).Record, r => r.TRANSACTIONID == paid.UTRNUMBER); }
+            finally { Thread.CurrentThread.CurrentCulture = culture; }
         }
 
         [Fact]

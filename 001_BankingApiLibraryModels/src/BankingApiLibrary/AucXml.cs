@@ -236,7 +236,7 @@ namespace BankingApiLibrary
                 client.QueryString.Add("DEBITACC", model.DEBITACC);
                 client.QueryString.Add("CREDITACC", model.CREDITACC);
                 client.QueryString.Add("IFSC", model.IFSC);
-                client.QueryString.Add("AMOUNT", Convert.ToString(model.AMOUNT));
+                client.QueryString.Add("AMOUNT", Convert.ToString(model.AMOUNT, System.Globalization.CultureInfo.InvariantCulture));
                 client.QueryString.Add("CURRENCY", model.CURRENCY);
                 client.QueryString.Add("TXNTYPE", model.TXNTYPE);
                 client.QueryString.Add("OTP", model.OTP.ToString());
@@ -404,8 +404,8 @@ namespace BankingApiLibrary
                 client.QueryString.Add("USERID", model.USERID);
                 client.QueryString.Add("URN", model.URN);
                 client.QueryString.Add("ACCOUNTNO", model.ACCOUNTNO);
-                client.QueryString.Add("FROMDATE", model.FROMDATE.ToString("MM/dd/yyyy"));
-                client.QueryString.Add("TODATE", model.TODATE.ToString("MM/dd/yyyy"));
+                client.QueryString.Add("FROMDATE", model.FROMDATE.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture));
+                client.QueryString.Add("TODATE", model.TODATE.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture));
 
                 HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
