@@ -102,7 +102,7 @@ namespace ExportJSON
             switch (column.DataType.Name.ToLower())
             {
                 case "guid":
-                    return DataTypeEnum.adVariant;
+                    return DataTypeEnum.adGUID;
                 case "boolean":
                     return DataTypeEnum.adBoolean;
                 case "bool":
