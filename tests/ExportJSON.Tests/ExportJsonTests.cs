@@ -79,20 +79,17 @@ public class ExportJsonTests
     public void TypeMapGoesBothWays()
     {
         Type[] same = { typeof(bool), typeof(byte), typeof(char), typeof(DateTime), typeof(decimal), typeof(double), typeof(short),
-            typeof(int), typeof(long), typeof(sbyte), typeof(float), typeof(string), typeof(ushort), typeof(uint), typeof(ulong) };
+            typeof(int), typeof(long), typeof(sbyte), typeof(float), typeof(string), typeof(ushort), typeof(uint), typeof(ulong), typeof(Guid) };
         DataTable t = new DataTable();
         foreach (Type type in same)
             t.Columns.Add(type.Name, type);
         t.Columns.Add("Long", typeof(string)).MaxLength = 5000;
-        t.Columns.Add("Guid", typeof(Guid));
         t.Columns.Add("Span", typeof(TimeSpan));
         Recordset rs = RecordsetBridge.CreateRecordsetSkeletonFromDataTable(t);
         foreach (Type type in same)
             Assert.Equal(type, RecordsetBridge.GetCLRTypeFromADODBField(rs.Fields[type.Name]));
         Assert.Equal(DataTypeEnum.adVarWChar, rs.Fields["String"].Type);
         Assert.Equal(DataTypeEnum.adLongVarWChar, rs.Fields["Long"].Type);
-        Assert.Equal(DataTypeEnum.adVariant, rs.Fields["Guid"].Type);
-        Assert.Equal(typeof(string), RecordsetBridge.GetCLRTypeFromADODBField(rs.Fields["Guid"]));
         Assert.Equal(DataTypeEnum.adBigInt, rs.Fields["Span"].Type);
     }
 
