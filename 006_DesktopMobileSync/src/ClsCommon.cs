@@ -108,9 +108,9 @@ namespace DesktopMobileSync
                 {
                     if (dgv.Columns[i].ValueType == typeof(System.String))
                         if (stroupt == "")
-                            stroupt = dgv.Columns[i].Name + " like '%" + TextToSearch + "%'";
+                            stroupt = dgv.Columns[i].Name + " like '%" + TextToSearch.Replace("'", "''") + "%'";
                         else
-                            stroupt = stroupt + " OR " + dgv.Columns[i].Name + " like '%" + TextToSearch + "%'";
+                            stroupt = stroupt + " OR " + dgv.Columns[i].Name + " like '%" + TextToSearch.Replace("'", "''") + "%'";
                     else if (dgv.Columns[i].ValueType == typeof(double))
                     {
                         if (IsNumeric(TextToSearch))
@@ -183,7 +183,7 @@ namespace DesktopMobileSync
             piDongalNo = Convert.ToString(args[3]);
 
             string[] values = null;
-            values = ReadPHP(System.Configuration.ConfigurationManager.AppSettings["DbDetailsUrl"] ?? "http://dbconfig.example/DbDetails.php?DBDet=MobileDB").Split(new string[] { "," }, StringSplitOptions.None);
+            values = ReadPHP(System.Configuration.ConfigurationManager.AppSettings["DbDetailsUrl"] ?? "https://dbconfig.example/DbDetails.php?DBDet=MobileDB").Split(new string[] { "," }, StringSplitOptions.None);
 
             pDatabaseName = "kuber_erp_maindb";
             mDatabaseName = "km_" + piDongalNo + "_" + piFirmNo;
@@ -228,6 +228,8 @@ namespace DesktopMobileSync
                 mySqlTransaction.Commit();
             }
             mySqlTransaction = null;
+            if (_SeverConnection != null) _SeverConnection.Close();
+            if (_pSeverConnection != null) _pSeverConnection.Close();
         }
 
         public static void mySqlRollBackTransaction(MySqlTransaction mySqlTransaction)
@@ -237,6 +239,8 @@ namespace DesktopMobileSync
                 mySqlTransaction.Rollback();
             }
             mySqlTransaction = null;
+            if (_SeverConnection != null) _SeverConnection.Close();
+            if (_pSeverConnection != null) _pSeverConnection.Close();
         }
         #endregion
 
@@ -255,6 +259,7 @@ namespace DesktopMobileSync
                 oleDbTransaction.Commit();
             }
             oleDbTransaction = null;
+            _Connection.Close();
         }
 
         public static void oleDbRollBackTransaction(OleDbTransaction oleDbTransaction)
@@ -264,6 +269,7 @@ namespace DesktopMobileSync
                 oleDbTransaction.Rollback();
             }
             oleDbTransaction = null;
+            _Connection.Close();
         }
         #endregion
 
@@ -318,6 +324,7 @@ namespace DesktopMobileSync
             }
             catch (Exception)
             {
+                throw;
             }
             finally
             {

@@ -116,6 +116,7 @@ namespace DesktopMobileSync
             catch (Exception ex)
             {
                 MessageBox.Show(ex.Message);
+                throw;
             }
         }
 
@@ -135,6 +136,7 @@ namespace DesktopMobileSync
             catch (Exception ex)
             {
                 MessageBox.Show(ex.Message);
+                throw;
             }
         }
 
