@@ -88,10 +88,9 @@ Public Class eWayBillHandle
         vehicleJs("reasonCode") = "1"
         vehicleJs("reasonRem") = "vehicle broke down"
         vehicleJs("transMode") = "1"
-        ' If the detail has no VehiclListDetails object, the indexer returns Nothing and this line
-        ' throws.
-        vehicleJs("transDocNo") = jo("VehiclListDetails")("transDocNo")
-        vehicleJs("transDocDate") = jo("VehiclListDetails")("transDocDate")
+        ' Taken from the VehiclListDetails object, or the first entry of that list; none if it is missing.
+        vehicleJs("transDocNo") = jo.SelectTokens("VehiclListDetails..transDocNo").FirstOrDefault()
+        vehicleJs("transDocDate") = jo.SelectTokens("VehiclListDetails..transDocDate").FirstOrDefault()
         Return vehicleJs.ToString
     End Function
 
