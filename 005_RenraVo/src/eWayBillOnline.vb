@@ -167,12 +167,13 @@ Imports RenraVo.DataAccess
 
         'Call web client.
         _Client = New WebClient()
-        _Client.QueryString.Add("GSTIN", _GSTIN)
-        _Client.QueryString.Add("ewayUserId", _eWayUserID)
-        _Client.QueryString.Add("ewayPassword", _eWayPassword)
-        'Sent query string so it's encoded in the url.
+        Dim nvAuth As New NameValueCollection()
+        nvAuth.Add("GSTIN", _GSTIN)
+        nvAuth.Add("ewayUserId", _eWayUserID)
+        nvAuth.Add("ewayPassword", _eWayPassword)
+        'Sent in the posted form only, so the password stays out of the url.
         'Call upload value so it get posted.
-        _RetData = _Client.UploadValues(_BaseUrl & "GetAuthToken", "POST", _Client.QueryString)
+        _RetData = _Client.UploadValues(_BaseUrl & "GetAuthToken", "POST", nvAuth)
 
         'Get response string from webclient.
         _ResponseString = Encoding.UTF8.GetString(_RetData)
