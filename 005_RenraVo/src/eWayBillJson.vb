@@ -121,7 +121,7 @@ Public Class eWayBillJson
                     AddStringValue(child, "productDesc", dtFillterd2.Rows(i).Item("ColDescription") & "".ToString)
                     AddIntegerValue(child, "hsnCode", dtFillterd2.Rows(i).Item("ColHSN") & "".ToString)
                     AddDecimalValue(child, "quantity", dtFillterd2.Rows(i).Item("ColQty") & "".ToString, _NumberOfDecimalInQuantity)
-                    AddStringValue(child, "qtyUnit", If((dtFillterd2.Rows(i).Item("ColUnit") & "".ToString) <> "", dtFillterd2.Rows(i).Item("ColUnit").ToString.Substring(0, 3), ""))
+                    AddStringValue(child, "qtyUnit", If((dtFillterd2.Rows(i).Item("ColUnit") & "".ToString) <> "", Left(dtFillterd2.Rows(i).Item("ColUnit").ToString, 3), ""))
                     AddDecimalValue(child, "taxableAmount", dtFillterd2.Rows(i).Item("ColAssValue") & "".ToString)
                     AddDecimalValue(child, "sgstRate", dtFillterd2.Rows(i).Item("ColSGSTPercent") & "".ToString)
                     AddDecimalValue(child, "cgstRate", dtFillterd2.Rows(i).Item("ColCGSTPercent") & "".ToString)
@@ -179,7 +179,7 @@ Public Class eWayBillJson
 
                 AddStringValue(jobj, "vehicleType", "R")
 
-                TotalAmount = dr("ColCGSTAmount") + dr("ColSGSTAmount") + dr("ColIGSTAmount") + dr("ColCessAmount")
+                TotalAmount = If(IsDBNull(dr("ColCGSTAmount")), 0, dr("ColCGSTAmount")) + If(IsDBNull(dr("ColSGSTAmount")), 0, dr("ColSGSTAmount")) + If(IsDBNull(dr("ColIGSTAmount")), 0, dr("ColIGSTAmount")) + If(IsDBNull(dr("ColCessAmount")), 0, dr("ColCessAmount"))
 
                 AmountDiff = _DBHelper.ExecuteScalar("SELECT Col94 FROM WaT51 WHERE Col99 = '" & Replace(dr("ColCode") & "", "'", "''") & "'")
 
@@ -251,7 +251,7 @@ Public Class eWayBillJson
             If dr("ColDocDate") > DateTime.Today Then
                 Throw New Exception("002 The Bill Date should be less than or equal to current date.")
             End If
-            If dr("ColTransDate") < dr("ColDocDate") Then
+            If Not IsDBNull(dr("ColTransDate")) AndAlso dr("ColTransDate") < dr("ColDocDate") Then
                 Throw New Exception("003 The Transport document Date should be greater than equal to Bill date.")
             End If
             If (dr("ColHSN") & "") = "" Then
@@ -281,9 +281,10 @@ Public Class eWayBillJson
     Private Sub AddDecimalValue(ByRef jobj As JObject, ByVal ItmName As String, ByVal valToAdd As String, Optional ByVal decimals As Integer = -1)
         Dim strtemp As String = Nothing
         If decimals < 0 Then decimals = _NumberOfDecimalInAmount
+        If valToAdd = "" Then valToAdd = "0"
         If _RemoveDecimalIfZero Then
             strtemp = Decimal.Parse(valToAdd, System.Globalization.NumberStyles.Float).ToString("0." & New String("#"c, decimals))
-            If strtemp.Contains(".") Then
+            If strtemp.Contains(Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator) Then
                 jobj(ItmName) = Convert.ToDecimal(strtemp)
             Else
                 jobj(ItmName) = Convert.ToInt32(strtemp)

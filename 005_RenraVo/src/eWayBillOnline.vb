@@ -577,7 +577,7 @@ Imports RenraVo.DataAccess
                 'Check Date.
                 If .Item("ColDocDate") > Date.Today Then
                     Throw New Exception("The Bill Date should be less than or equal to current date.")
-                ElseIf .Item("ColTransDate") < .Item("ColDocDate") Then
+                ElseIf Not IsDBNull(.Item("ColTransDate")) AndAlso .Item("ColTransDate") < .Item("ColDocDate") Then
                     Throw New Exception("The Transport document Date should be greater than equal to Bill date.")
                 End If
 
@@ -627,9 +627,10 @@ Imports RenraVo.DataAccess
 #Region "Data Reader for Data Table"
     Private Sub AddDecimalValue(ByRef jobj As JObject, ByVal ItmName As String, ByVal valToAdd As String)
         Dim tmpValue As String = Nothing
+        If valToAdd = "" Then valToAdd = "0"
         tmpValue = Decimal.Parse(valToAdd, System.Globalization.NumberStyles.Float).ToString("0.##")
 
-        If tmpValue.Contains(".") Then
+        If tmpValue.Contains(Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator) Then
             jobj(ItmName) = Convert.ToDecimal(tmpValue)
         Else
             jobj(ItmName) = Convert.ToInt32(tmpValue)
@@ -768,7 +769,7 @@ Imports RenraVo.DataAccess
                     AddStringValue(objJChlid, "productDesc", dt.Rows(J).Item("ColDescription") & "".ToString)
                     AddIntegerValue(objJChlid, "hsnCode", Left(dt.Rows(J).Item("ColHSN") & "".ToString, 4))
                     AddDecimalValue(objJChlid, "quantity", dt.Rows(J).Item("ColQty") & "".ToString)
-                    AddStringValue(objJChlid, "qtyUnit", If(dt.Rows(J).Item("ColUnit") & "".ToString <> "", dt.Rows(J).Item("ColUnit").ToString.Substring(0, 3), ""))
+                    AddStringValue(objJChlid, "qtyUnit", If(dt.Rows(J).Item("ColUnit") & "".ToString <> "", Left(dt.Rows(J).Item("ColUnit").ToString, 3), ""))
                     AddDecimalValue(objJChlid, "cgstRate", dt.Rows(J).Item("ColCGSTPercent") & "".ToString)
                     AddDecimalValue(objJChlid, "sgstRate", dt.Rows(J).Item("ColSGSTPercent") & "".ToString)
                     AddDecimalValue(objJChlid, "igstRate", dt.Rows(J).Item("ColIGSTPercent") & "".ToString)
@@ -804,7 +805,7 @@ Imports RenraVo.DataAccess
                 AddIntegerValue(objJMain, "transactionType", 1)
 
                 'Calculat. Other Amount.
-                Dim dblGSTValue As Double = drItem("ColCGSTAmount") + drItem("ColSGSTAmount") + drItem("ColIGSTAmount") + drItem("ColCessAmount")
+                Dim dblGSTValue As Double = If(IsDBNull(drItem("ColCGSTAmount")), 0, drItem("ColCGSTAmount")) + If(IsDBNull(drItem("ColSGSTAmount")), 0, drItem("ColSGSTAmount")) + If(IsDBNull(drItem("ColIGSTAmount")), 0, drItem("ColIGSTAmount")) + If(IsDBNull(drItem("ColCessAmount")), 0, drItem("ColCessAmount"))
                 Dim dblBillTotalAmound As Double = CDbl(_DBHelperYear.ExecuteScalar("SELECT Col94 FROM WaT51 WHERE Col99 = '" & CStr(drItem("ColCode") & "").Replace("'", "''") & "'"))
                 AddDecimalValue(objJMain, "otherValue", dblBillTotalAmound - (drItem("ColTotTaxableAmt") + dblGSTValue))
 

@@ -81,6 +81,21 @@ Public Class EWayBillTests
     End Sub
 
     <Fact>
+    Public Sub BlankTaxesAndTransportDateAndShortUnitAreWrittenAndSent()
+        ' an intra-state bill without IGST, cess or cess rate, and no transport document date
+        Dim db As New DBHelper(Year, "System.Data.OleDb")
+        db.ExecuteNonQuery("Update WaeWayBill Set ColIGSTAmount = Null, ColCessAmount = Null, ColGSTCessPercent = Null, ColTransDate = Null Where ColCode = 'SL1'")
+        Dim b1 = Bills()(0)
+        Assert.Equal({"0", "0", "0.5", "", "0"}, {b1("igstValue"), b1("cessValue"), b1("OthValue"), b1("transDocDate"), b1("itemList")(0)("cessRate")}.Select(Function(v) CStr(v)))
+
+        ' its unit of two letters too
+        db.ExecuteNonQuery("Update WaeWayBill Set ColUnit = 'KG' Where ColCode = 'SL1'")
+        Assert.Equal(Refusal, Assert.Throws(Of Exception)(Sub() Online("ColCode = 'SL1'").ProcesseWayBill()).Message)
+        Dim sent = JObject.Parse(File.ReadAllText(dir & "/bill.json"))
+        Assert.Equal({"0", "0", "0.5", "", "0", "KG"}, {sent("igstValue"), sent("cessValue"), sent("otherValue"), sent("transDocDate"), sent("itemList")(0)("cessRate"), sent("itemList")(0)("qtyUnit")}.Select(Function(v) CStr(v)))
+    End Sub
+
+    <Fact>
     Public Sub MadeBillOpensTheFilledDialogWhoseButtonsStopAtTheRefusal()
         Dim shown As String = Nothing, cancel As String = Nothing, dialog As Form = Nothing
         ' ticks in the dialog's own message loop once it is shown
