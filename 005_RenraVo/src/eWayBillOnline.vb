@@ -250,7 +250,7 @@ Imports RenraVo.DataAccess
             nvCol.Add("jsonstring", JsonString)
 
             'Call upload value so it get posted.
-            _RetData = _Client.UploadValues(_BaseUrl & "GenerateEwayBill", "POST", nvCol)
+            _RetData = wc.UploadValues(_BaseUrl & "GenerateEwayBill", "POST", nvCol)
         End Using
 
         'Get response string from webclient.
