@@ -174,9 +174,9 @@ Public Class ObvezaMail
         If _MailTo.Trim() = "" Then
             Throw New System.Exception("Recipient EMail Address Is Compulsory")
         End If
+        Dim mailMsg As New MailMessage()
+        Dim smtpClient As New SmtpClient(_SMTPHost)
         Try
-            Dim mailMsg As New MailMessage()
-            Dim smtpClient As New SmtpClient(_SMTPHost)
             smtpClient.UseDefaultCredentials = False
             smtpClient.Credentials = New NetworkCredential(_From, _Password)
             smtpClient.Port = _SMPTPort
@@ -245,6 +245,15 @@ Public Class ObvezaMail
             Return True
         Catch ex As System.Exception
             Throw
+        Finally
+            ' The attachment and logo files are closed and the connection released, sent or not.
+            ' Mono's MailMessage.Dispose closes neither the attachments nor the alternate views.
+            mailMsg.Attachments.Dispose()
+            For Each avHtml As AlternateView In mailMsg.AlternateViews
+                avHtml.Dispose()
+            Next
+            mailMsg.Dispose()
+            smtpClient.Dispose()
         End Try
     End Function
 End Class

@@ -49,6 +49,9 @@ Public Class MailPrintTests
                 Assert.Contains("aW52b2ljZSBvbmU=", text) ' "invoice one"
                 Assert.Contains("cid:LOGO_IMAGE", text)
                 Assert.Contains("content-id: <logo_image>", text.ToLowerInvariant())
+                ' The attachment and the logo are closed once sent.
+                File.Open(Path.Combine(dir, "bill.txt"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
+                File.Open(Path.Combine(dir, "logo.png"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
             Finally
                 sink.Kill()
             End Try
@@ -62,9 +65,11 @@ Public Class MailPrintTests
     <InlineData("Attachment", "Attachment File Not Exists")>
     <InlineData("LogoFilePath", "Logo File Not Exists")>
     Public Sub SendRefusesAMissingSenderPasswordRecipientOrFile(field As String, message As String)
-        Dim m = Mail(1, TempDir())
+        Dim dir = TempDir(), m = Mail(1, dir)
         CallByName(m, field, CallType.Let, If(field = "Attachment" OrElse field = "LogoFilePath", "/no/such/file.png", " "))
         Assert.StartsWith(message, Assert.Throws(Of Exception)(Function() m.Send()).Message)
+        ' An attachment opened before the refusal is closed again.
+        File.Open(Path.Combine(dir, "bill.txt"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
     End Sub
 
     <Fact>
