@@ -59,7 +59,7 @@ Module CopyFirmVerbs
         Loop
         Application.DoEvents()
         If ended Is Nothing Then
-            Console.WriteLine("nothing copied: the source folder is missing or a path is empty")
+            Console.WriteLine("the copy ended without its completion report")
             Return 1
         End If
         Console.WriteLine("folders {0}, files {1}, size {2}, elapsed {3}{4}", ended.TotalDirectoryCount_String, ended.TotalFileCount_String,

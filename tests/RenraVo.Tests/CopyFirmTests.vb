@@ -109,6 +109,8 @@ Public Class CopyFirmTests
         Assert.Equal("target", File.ReadAllText(dst & "/same.txt"))
         Assert.Equal("new text", File.ReadAllText(dst & "/sub/changed.txt"))
         Assert.Equal("n", File.ReadAllText(dst & "/new.txt"))
+        ' A source that is not there is refused to the caller.
+        Assert.Throws(Of DirectoryNotFoundException)(Sub() copy.BeginOperation(src & "-none", dst, Copy.DirectoryParsing.IncludeSubfolders))
         Directory.Delete(src, True)
         Directory.Delete(dst, True)
     End Sub

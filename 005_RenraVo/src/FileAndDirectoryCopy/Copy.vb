@@ -66,6 +66,8 @@ Public Class Copy
 							  ByVal parsingInstructions As DirectoryParsing)
 
 		Try
+			' A copy still running is refused: its worker would go on over the counters reset below.
+			If IsBusy Then Throw New InvalidOperationException("A copy is already running.")
 			' A path made only of whitespace is rejected as well as a null or empty one.
 			If String.IsNullOrEmpty(sourceDirectoryPath) OrElse sourceDirectoryPath.Trim() = "" Then Throw New ArgumentException("The directory path to copy from cannot be null or empty.")
 			If String.IsNullOrEmpty(targetBaseDirectoryPath) OrElse targetBaseDirectoryPath.Trim() = "" Then Throw New ArgumentException("The directory path to copy to cannot be null or empty.")
@@ -106,6 +108,8 @@ Public Class Copy
 			BGW.RunWorkerAsync(bgwInstructions)
 
 		Catch ex As Exception
+			' No copy starts, so the caller is told why.
+			Throw
 		End Try
 
 	End Sub
