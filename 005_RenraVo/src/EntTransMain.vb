@@ -206,7 +206,7 @@ Public Class EntTransMain
     <ComponentModel.Description("ExpA1501")> Public Property ExpA1501() As Double
     <ComponentModel.Description("ExpA1502")> Public Property ExpA1502() As Double
     <ComponentModel.Description("ExpA1503")> Public Property ExpA1503() As Double
-    <ComponentModel.Description("ExpA1404")> Public Property ExpA1504() As Double
+    <ComponentModel.Description("ExpA1504")> Public Property ExpA1504() As Double
     <ComponentModel.Description("ExpA1405")> Public Property ExpA1405() As Double
     <ComponentModel.Description("ExpA1505")> Public Property ExpA1505() As Double
     <ComponentModel.Description("ExpA1400")> Public Property ExpA1400() As Double

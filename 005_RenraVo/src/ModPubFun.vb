@@ -579,7 +579,7 @@ procError:
     End Function
     Public Function validateItcValues(ByVal prvAmt As Double, ByVal curntAmt As Double) As Boolean
         Dim returnVal As Boolean
-        If CLng(prvAmt) And CLng(curntAmt) Then
+        If CLng(prvAmt) <> 0 And CLng(curntAmt) <> 0 Then
             returnVal = IIf((Double.Parse(curntAmt) <= Double.Parse(prvAmt)), True, False)
         End If
         Return returnVal

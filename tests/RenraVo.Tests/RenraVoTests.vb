@@ -51,4 +51,19 @@ Public Class RenraVoTests
         Assert.Equal(code, StateList.GetStateCode(name))
     End Sub
 
+    <Theory>
+    <InlineData(2, 1, True)>
+    <InlineData(1, 2, False)>
+    <InlineData(0, 1, False)>
+    Public Sub ItcAmountIsValidWhenNotAboveThePreviousOne(previous As Double, current As Double, valid As Boolean)
+        Assert.Equal(valid, validateItcValues(previous, current))
+    End Sub
+
+    <Fact>
+    Public Sub EachEntryPropertyHasAColumnKeyOfItsOwn()
+        Dim keys = ComponentModel.TypeDescriptor.GetProperties(GetType(EntTransMain)).Cast(Of ComponentModel.PropertyDescriptor)().
+            Select(Function(p) p.Description).Where(Function(d) d <> "").ToList()
+        Assert.Equal(keys.Count, keys.Distinct().Count())
+    End Sub
+
 End Class
