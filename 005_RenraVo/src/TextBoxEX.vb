@@ -115,7 +115,7 @@
     Private pInputType As InputType = InputType.NormalText
     <System.ComponentModel.Category("My TextBox Attributes"), _
     System.ComponentModel.Description("Get or Set Input Type"), _
-    System.ComponentModel.DefaultValue(0)> Public Property xInputType() As InputType
+    System.ComponentModel.DefaultValue(InputType.ProperCase)> Public Property xInputType() As InputType
         Get
             Return pInputType
         End Get
@@ -314,6 +314,7 @@
             frm.ListDataSource = ListDataSource
             frm.ListFormatString = ListFormatString
             frm.ShowDialog()
+            frm.Dispose()
             If xInputType = InputType.ListOnly Then
                 SendKeys.Send("{Tab}")
             Else
@@ -349,6 +350,8 @@
                     ' Delete shifts every slot after the caret one place left, taking the next
                     ' slot's character and stepping over separators. It then fills the last slot
                     ' with pMaskChar. The key is marked handled, so only the rebuilt text applies.
+                    ' A caret on a separator deletes the slot after it, as typing there fills it.
+                    If l < aMask.Length AndAlso InStr(".-\/,", aMskMask.GetValue(l)) > 0 Then l += 1
                     For i As Integer = l To aMask.Length - 1
                         Select Case aMskMask.GetValue(i + 1)
                             Case ".", "-", "\", "/", ","
@@ -562,9 +565,9 @@
             ' smith" becomes "John Smith".
             Text = StrConv(Text, vbProperCase)
         ElseIf pInputType = InputType.DateOnly Then
-            ' SetDate yields day/month/year text, which CDate parses using the current culture's
-            ' date order. The result is then written in pDateFormat.
-            Text = Format(CDate(SetDate(Text)), pDateFormat)
+            ' SetDate yields day/month/year text, which is parsed day first whatever the current
+            ' culture's date order. The result is then written in pDateFormat.
+            Text = Format(Date.Parse(SetDate(Text), New Globalization.DateTimeFormatInfo With {.ShortDatePattern = "dd/MM/yyyy"}), pDateFormat)
         End If
     End Function
 
@@ -664,11 +667,12 @@
             If Val(tmpYY) <> 0 Then
                 SetDate = Trim(tmpDd & "/" & tmpMM & "/" & tmpYY)
                 Dim mnt As Date
-                mnt = CDate(Format(Date.Today, "dd") & "/" & tmpMM & "/" & tmpYY)
+                mnt = New Date(Val(tmpYY), Val(tmpMM), 1)
                 tmpPart = Microsoft.VisualBasic.Left(SetDate, 2)
-                ' A day past the end of the chosen month is replaced by today's day.
+                ' A day past the end of the chosen month is replaced by today's day, kept within
+                ' the month.
                 If Date.DaysInMonth(mnt.Year, mnt.Month) < Val(Microsoft.VisualBasic.Left(SetDate, 2)) Then
-                    tmpDd = Format(Date.Today, "dd")
+                    tmpDd = Format(Math.Min(Date.Today.Day, Date.DaysInMonth(mnt.Year, mnt.Month)), "00")
                     SetDate = tmpDd & Microsoft.VisualBasic.Right(SetDate, Microsoft.VisualBasic.Len(SetDate) - 2)
                 End If
                 Exit Function
@@ -678,10 +682,10 @@
         If Val(tmpYY) <> 0 Then
             SetDate = Trim(tmpDd & "/" & tmpMM & "/" & tmpYY)
             Dim mnt As Date
-            mnt = CDate(Format(Date.Today, "dd") & "/" & tmpMM & "/" & tmpYY)
+            mnt = New Date(Val(tmpYY), Val(tmpMM), 1)
             tmpPart = Microsoft.VisualBasic.Left(SetDate, 2)
             If Date.DaysInMonth(mnt.Year, mnt.Month) < Val(Microsoft.VisualBasic.Left(SetDate, 2)) Then
-                tmpDd = Format(Date.Today, "dd")
+                tmpDd = Format(Math.Min(Date.Today.Day, Date.DaysInMonth(mnt.Year, mnt.Month)), "00")
                 SetDate = tmpDd & Microsoft.VisualBasic.Right(SetDate, Microsoft.VisualBasic.Len(SetDate) - 2)
             End If
         Else
@@ -740,6 +744,7 @@
         WaterContainer.Width = Me.Width - 4
 
         ' Set the Brush Color 
+        WaterBrush.Dispose()
         WaterBrush = New SolidBrush(WaterColor)
 
         ' Paint the watermark.
@@ -766,6 +771,7 @@
     End Sub
     Private Sub RemoveWatermark()
         Me.Controls.Remove(WaterContainer)
+        WaterContainer.Dispose()
     End Sub
     Private Sub ChangeFont(ByVal sender As Object, ByVal e As System.EventArgs)
 

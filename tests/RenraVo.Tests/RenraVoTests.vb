@@ -66,4 +66,56 @@ Public Class RenraVoTests
         Assert.Equal(keys.Count, keys.Distinct().Count())
     End Sub
 
+    Private Class DateBox
+        Inherits TextBoxEX
+        Sub Press(keys As String)
+            For Each c In keys
+                OnKeyPress(New Windows.Forms.KeyPressEventArgs(c))
+            Next
+        End Sub
+        Sub Delete()
+            OnKeyDown(New Windows.Forms.KeyEventArgs(Windows.Forms.Keys.Delete))
+        End Sub
+        Sub Leave()
+            OnValidated(EventArgs.Empty)
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub DateBoxReadsDayFirstOnAMonthFirstSystemAndKeepsItsMask()
+        Dim culture = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Using box As New DateBox With {.xInputType = TextBoxEX.InputType.DateOnly}
+                box.Text = "05/03/2024"
+                box.Leave()
+                Assert.Equal("05/03/2024", box.Text)
+                ' A day past the end of the month gives way to one inside it.
+                Assert.Equal(2, Date.ParseExact(box.SetDate("30/02/2024"), "dd/MM/yyyy", Nothing).Month)
+                ' Delete on a separator deletes the digit after it; the separators stay.
+                box.xMask = "##/##/####"
+                box.Press("05032024")
+                box.SelectionStart = 2
+                box.Delete()
+                Assert.Equal("05/32/024 ", box.Text)
+            End Using
+        Finally
+            Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TextBoxKeepsNormalTextSetInTheDesignerAndDisposesItsWatermarkPanel()
+        Dim inputType = ComponentModel.TypeDescriptor.GetProperties(GetType(TextBoxEX))("xInputType")
+        Using box As New TextBoxEX
+            Assert.False(inputType.ShouldSerializeValue(box))
+            box.xInputType = TextBoxEX.InputType.NormalText
+            Assert.True(inputType.ShouldSerializeValue(box))
+            Dim hint = box.Controls(0)
+            box.Text = "a"
+            box.xWatermarkText = "Name"
+            Assert.True(hint.IsDisposed)
+        End Using
+    End Sub
+
 End Class
