@@ -284,7 +284,7 @@ Partial Public Class ObvezaImportEntryFromExcel
     End Function
     ''' <summary>
     ''' Returns one row per distinct combination of the group columns, with each aggregate column
-    ''' summed and a running ColCount from 1. For example, grouping by ColVouNo over two rows of
+    ''' summed over its marked rows (ColSel "*", the ones saved) and a running ColCount from 1. For example, grouping by ColVouNo over two rows of
     ''' voucher 5 with ColProdAmt 100 and 50 gives one row with ColProdAmt 150. Column names are
     ''' split on commas only, so they must be listed without spaces.
     ''' </summary>
@@ -319,8 +319,8 @@ Partial Public Class ObvezaImportEntryFromExcel
             Dim indSum As Integer
             For indSum = 0 To AggregateArray.Length - 1
                 ' Compute returns DBNull when no row matches. Appending "" and using Val turns
-                ' that into 0.
-                dr(AggregateArray(indSum)) = Val(i_dSourceTable.Compute("Sum(" & AggregateArray(indSum) & ")", ST.ToString) & "")
+                ' that into 0. An unmarked line is not saved, so its bill total leaves it out.
+                dr(AggregateArray(indSum)) = Val(i_dSourceTable.Compute("Sum(" & AggregateArray(indSum) & ")", ST.ToString & " And ColSel = '*'") & "")
             Next
             dr("ColCount") = Count
             Count = Count + 1

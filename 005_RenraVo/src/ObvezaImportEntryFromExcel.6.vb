@@ -123,9 +123,15 @@ Partial Public Class ObvezaImportEntryFromExcel
                     Continue For
                 End If
 
-                ' The last row closes its voucher. It is handled here so the lookahead at i + 1
+                ' The next selected row (unselected ones are not saved) tells whether this row
+                ' closes its voucher.
+                Dim iNext As Integer = i + 1
+                Do While iNext < GrdDisplay.RowCount AndAlso GrdDisplay("ColSel", GrdDisplay.Rows(iNext).Index).Value = ""
+                    iNext += 1
+                Loop
+                ' The last selected row closes its voucher. It is handled here so the lookahead
                 ' below is never reached past the end.
-                If i = (GrdDisplay.RowCount - 1) Then
+                If iNext = GrdDisplay.RowCount Then
                     CollectLedgerInfo(objINComn, strVoucherCode, strVType2Let)
                     If _IsFromAPI Then
                         InsertMultiPayRecord(strVoucherCode, i)
@@ -135,7 +141,7 @@ Partial Public Class ObvezaImportEntryFromExcel
 
                 ' When the next row starts a different voucher, this voucher's ledger postings are
                 ' written now.
-                If CountFromGrid <> Val(GrdDisplay("ColCount", GrdDisplay.Rows(i + 1).Index).Value) Then
+                If CountFromGrid <> Val(GrdDisplay("ColCount", GrdDisplay.Rows(iNext).Index).Value) Then
                     CollectLedgerInfo(objINComn, strVoucherCode, strVType2Let)
                     If _IsFromAPI Then
                         InsertMultiPayRecord(strVoucherCode, i)

@@ -188,6 +188,15 @@ Public Class ImportTests
         Assert.Empty(Rows("Select Col99 From WaT52 Union All Select Col99 From WaT74"))
     End Sub
 
+    ' A setting of 40 rows: saved with the expense rows, before the party state was added.
+    <Fact>
+    Public Sub ASettingSavedBeforeThePartyStateIsReadWhole()
+        Db("Firm1.mdb").ExecuteNonQuery("Insert Into WaM28 (Col99, Col98, Col97, Col95) Select 'IMPXLSET2', Col98, Col97, Col95 From WaM28 Where Col99 = 'IMPXLSET0' And Col95 < 40")
+        Dim order = Book(dir & "/order.xls", Line("09/01/2025|SO-1", Patil, Rod, 10, 50))
+        Assert.Equal({Loaded, Saved}, Import(Kind.SalesOrder, order, "S01", setting:="IMPXLSET2"))
+        Assert.Equal({"OSO1|SO-1|500"}, Rows("Select Col99, Col97, Col94 From WaT51"))
+    End Sub
+
     ' Auto-add off: party, product (by alias) and HSN code must exist. Bills in error are unmarked,
     ' Space cannot mark them; the next Save saves the rest.
     <Fact>
@@ -226,6 +235,25 @@ Public Class ImportTests
         Assert.Equal("'PDD1'", ret)
         Assert.Equal({"PDD1|B-1|590"}, Rows("Select Col99, Col97, Col94 From WaT51 Order By Col99"))
         Assert.Equal({"A100|C|590", "I201|D|45", "I202|D|45", "P0021800|D|500"}, Rows("Select Col96, Col93, Col94 From WaT74 Order By Col96"))
+    End Sub
+
+    ' A bill's valid line marked again with Space while its other line stays in error: the
+    ' marked line is saved with its ledger, though the next grid row is the same bill's unmarked one.
+    <Fact>
+    Public Sub ALineMarkedAgainBeforeItsBillsLineInErrorIsSavedWithItsLedger()
+        Db("Firm1.mdb").ExecuteNonQuery("Update WaM28 Set Col97 = 'Alias' Where Col99 = 'IMPXLSET0' And Col95 = 32")
+        Dim bills = Book(dir & "/mixed.xls", Line("05/01/2025|INV-1", Patil, Rod, 10, 50), Line("05/01/2025|INV-1", Patil, "Copper Wire||7408|18", 2, 120),
+                         Line("06/01/2025|INV-2", Shah, Pipe, 10, 33.35))
+        Dim said = Import(Kind.SalesInvoice, bills, "S01", "S02",
+            more:=Sub(f)
+                      f.GrdDisplay.CurrentCell = f.GrdDisplay("ColVouNo", 0)
+                      GetType(Control).GetMethod("OnKeyDown", Hidden).Invoke(f.GrdDisplay, {New KeyEventArgs(Keys.Space)})
+                      f.BtnSaveEntry.PerformClick()
+                  End Sub)
+        Assert.Equal({Loaded, Errors, "This Is Invalid Entry Modify Excel Data And Try Again", Saved}, said)
+        Assert.Equal({"SDC1|590", "SDC2|374"}, Rows("Select Col99, Col94 From WaT51 Order By Col99"))
+        Assert.Equal({"A1|D|590", "O101|C|45", "O102|C|45", "S0011800|C|500"}, Rows("Select Col96, Col93, Col94 From WaT74 Where Col99 = 'SDC1' Order By Col96"))
+        AssertBalanced()
     End Sub
 
 End Class
