@@ -140,7 +140,7 @@ Partial Public Class ObvezaImportEntryFromExcel
     Private Sub ProcessForImportFromAPI(ByVal sender As Object, ByVal e As Wait.WaitWindowEventArgs)
 
         Dim _objWebClient As New WebClient()
-        If _APIToDownloadData = "" Then Exit Sub
+        If _APIToDownloadData = "" Then _objWebClient.Dispose() : Exit Sub
         Try
             Dim result As String = _objWebClient.DownloadString(_APIToDownloadData)
             Dim ajobject As JObject = JObject.Parse(result)
@@ -155,6 +155,8 @@ Partial Public Class ObvezaImportEntryFromExcel
             e.Result = "Success"
         Catch exp As Exception
             MsgBox(exp.Message)
+        Finally
+            _objWebClient.Dispose()
         End Try
 
     End Sub

@@ -36,7 +36,7 @@ Partial Public Class ObvezaImportEntryFromExcel
             Dim rowWh() As DataRow = dtT51_2.Select(sWhere)
             ' A web match is reported only when a callback address is set.
             If rowWh.Length > 0 And _APIToCallBack <> "" Then
-                Dim wClient As WebClient = New WebClient()
+                Using wClient As WebClient = New WebClient()
                 ' #RecID# in the callback address is replaced by the row's record ID, and the
                 ' client's QueryString collection is sent as the POST body. A failed request
                 ' throws a WebException out of this function.
@@ -44,7 +44,10 @@ Partial Public Class ObvezaImportEntryFromExcel
                 Dim result As String = System.Text.Encoding.UTF8.GetString(response3)
 
                 Return True
+                End Using
             End If
+            ' A record already in the books is a duplicate with or without a callback address.
+            If rowWh.Length > 0 Then Return True
 
         End If
     End Function

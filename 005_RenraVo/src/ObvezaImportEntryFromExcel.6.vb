@@ -172,8 +172,9 @@ Partial Public Class ObvezaImportEntryFromExcel
                     ' import stays saved.
                     For i As Integer = 0 To RowCount - 1
                         If GrdDisplay("ColSel", GrdDisplay.Rows(i).Index).Value = "" Then Continue For
-                        Dim client = New System.Net.WebClient()
+                        Using client = New System.Net.WebClient()
                         Dim response As Object = client.UploadValues(_APIToCallBack.Replace("#RecID#", GrdDisplay("ColRecordID", GrdDisplay.Rows(i).Index).Value), "POST", client.QueryString)
+                        End Using
                     Next
                 Catch ex As Exception
                 End Try

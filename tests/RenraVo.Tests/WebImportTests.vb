@@ -66,9 +66,9 @@ Public Class WebImportTests
     End Function
 
     ' Start's webimport: the dialog downloads the orders as it opens; then Save.
-    Private Function Import(Optional type As ObvezaImport.ImportType = ObvezaImport.ImportType.SalesInvoice, Optional company As String = "SHOP1") As List(Of String)
+    Private Function Import(Optional type As ObvezaImport.ImportType = ObvezaImport.ImportType.SalesInvoice, Optional company As String = "SHOP1", Optional callback As Boolean = True) As List(Of String)
         Dim f As New ObvezaImportEntryFromExcel With {.ConnectionStringFirm = Jet("Firm1.mdb"), .ConnectionStringYear = Jet("Yr1/WinAcc1.mdb"),
-            .FirmNumber = 1, .YearNumber = 1, .ImpType = type, .APIToDownloadData = If(company = "", "", Url & "orders"), .APIToCallBack = If(company = "", "", Url & "callback/#RecID#"), .APICallerCompanyID = company}
+            .FirmNumber = 1, .YearNumber = 1, .ImpType = type, .APIToDownloadData = If(company = "", "", Url & "orders"), .APIToCallBack = If(company = "" OrElse Not callback, "", Url & "callback/#RecID#"), .APICallerCompanyID = company}
         Return Run(f, Sub()
                           If f.BtnDisplay.Visible Then f.BtnDisplay.PerformClick()
                           f.BtnSaveEntry.PerformClick()
@@ -114,6 +114,14 @@ Public Class WebImportTests
         Assert.Equal("A1|P1|H1", String.Join("|", Year.ExecuteDataTable("Select T.Col95, L.Col96, P.ColHSNCodeCol99 From (WaT51 T Inner Join WaT52 L On T.Col99 = L.Col99) Inner Join WaM20 P On L.Col96 = P.Col99 Where T.Col99 = 'SDC5'").Rows(0).ItemArray))
         ' the refused records are reported again by the duplicate check, but not after the save, which left them out
         Assert.Equal({"R1001x3", "R1002x2", "R1003x1"}, Callbacks())
+    End Sub
+
+    <Fact>
+    Public Sub WithoutACallbackAddressRecordsDownloadedAgainAreStillRefused()
+        Import(callback:=False)
+        Import(callback:=False)
+        Assert.Equal({"R1001", "R1002"}, Saved().Select(Function(r) r.Split("|"c)(0)))
+        Assert.Empty(Callbacks())
     End Sub
 
     <Fact>
