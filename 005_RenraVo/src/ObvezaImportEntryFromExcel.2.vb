@@ -325,7 +325,7 @@ Partial Public Class ObvezaImportEntryFromExcel
             Else
                 _dt = _dbHelperFirm.ExecuteDataTable("Select Col97 From WaM28 Where Col99 = 'IMPXLSET' And Col95 = 1 ")
                 If _dt.Rows.Count > 0 Then
-                    TxtListSetting.xCodeValue = _dt.Rows(0).Item("Col97")
+                    TxtListSetting.xCodeValue = _dt.Rows(0).Item("Col97") & ""
                 End If
                 If TxtListSetting.xCodeValue <> "" Then
                     ReadImportSetting(TxtListSetting.xCodeValue)
@@ -410,7 +410,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                 ' is refused. HDR=Yes takes the first row as column names. IMEX=1, set only for
                 ' .xls, reads mixed-type columns as text.
                 If ExeclFileExt.ToLower = ".xlsx" Then
-                    ExcelConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & ExcelFilePath & ";Extended Properties='Excel 8.0;HDR=Yes'"
+                    ExcelConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & ExcelFilePath & ";Extended Properties='Excel 12.0 Xml;HDR=Yes'"
                 ElseIf ExeclFileExt.ToLower = ".xls" Then
                     ExcelConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & ExcelFilePath & ";Extended Properties='Excel 8.0;HDR=Yes;IMEX=1'; "
                 Else

@@ -122,6 +122,7 @@ Partial Public Class ObvezaImportEntryFromExcel
             ' Errors are not raised. The text goes back in e.Result, with the inner exception
             ' added when there is one.
             e.Result = ex.Message.ToString() + vbNewLine + If(ex.InnerException Is Nothing, "", ex.InnerException.ToString())
+            ExcelConnection.Close()
         End Try
     End Sub
 

@@ -459,8 +459,8 @@ Partial Public Class ObvezaImportEntryFromExcel
     Const _UFTypeT51 As String = " Col87 In ( 'SCC','SDC','SCD','SDD','PCC','PDC','PCD','PDD','QSQ','QPQ','TSJ','DPR','RPL','JCE','JBI','JBO','BRB','BPB','CRB'," &
                                 "'CPB','JRJ','NCJ','NDJ','OSO','OPO','XCX','XDX','KSO','KPO' ) And Col95 In ( 'H','F' ) And Col86 = 1 "
 
-    Const _UFTypeT52 As String = " Col87 In ( 'SCC','SDC','SCD','SDD','PCC','PDC','PCD','PDD','QSQ','QPQ','TSJ','DPR','RPL','JCE','JBI','JBO' " &
-                                                         "And Col95 In ( 'M' ) And Col86 = 1 ) "
+    Const _UFTypeT52 As String = " Col87 In ( 'SCC','SDC','SCD','SDD','PCC','PDC','PCD','PDD','QSQ','QPQ','TSJ','DPR','RPL','JCE','JBI','JBO' ) " &
+                                                         "And Col95 In ( 'M' ) And Col86 = 1 "
 
     ''' <summary>
     ''' Uses the same six codes that end the _UFTypeT51 list, but requires Col95 to be M instead of
