@@ -528,9 +528,16 @@ Public Class PrintGrid
         If PrintTotalGridControl IsNot Nothing Then
             Try
                 ' Removes the two rows that Load appended, so it must stay in step with the number
-                ' added there. The empty Catch lets the dialog close even if fewer rows remain.
-                PrintGridControl.Rows.RemoveAt(PrintGridControl.Rows.Count - 1)
-                PrintGridControl.Rows.RemoveAt(PrintGridControl.Rows.Count - 1)
+                ' added there: from the source when the grid is bound, as Load added them, and
+                ' above the new-row placeholder, which cannot be removed. The empty Catch lets the
+                ' dialog close even if fewer rows remain.
+                If PrintGridControl.DataSource IsNot Nothing Then
+                    PrintGridControl.DataSource.Rows.RemoveAt(PrintGridControl.DataSource.Rows.Count - 1)
+                    PrintGridControl.DataSource.Rows.RemoveAt(PrintGridControl.DataSource.Rows.Count - 1)
+                Else
+                    PrintGridControl.Rows.RemoveAt(PrintGridControl.Rows.Count - If(PrintGridControl.NewRowIndex < 0, 1, 2))
+                    PrintGridControl.Rows.RemoveAt(PrintGridControl.Rows.Count - If(PrintGridControl.NewRowIndex < 0, 1, 2))
+                End If
             Catch
             End Try
         End If
@@ -562,11 +569,11 @@ Public Class PrintGrid
 
             For Each col In PrintGridControl.Columns
                 Try
-                    ' Only the last added row receives the totals, so the row before it stays
-                    ' blank as a gap between the data and the totals. Values are matched by column
-                    ' index with row 0 of the total grid. Any column that cannot be copied is
+                    ' Only the last added row (above any new-row placeholder) receives the totals,
+                    ' so the row before it stays blank as a gap between the data and the totals.
+                    ' Values are matched by column index with row 0 of the total grid. Any column that cannot be copied is
                     ' skipped by the empty Catch.
-                    PrintGridControl.Rows(PrintGridControl.Rows.Count - 1).Cells(col.index).value = PrintTotalGridControl.Rows(0).Cells(col.index).value
+                    PrintGridControl.Rows(PrintGridControl.Rows.Count - If(PrintGridControl.NewRowIndex < 0, 1, 2)).Cells(col.index).value = PrintTotalGridControl.Rows(0).Cells(col.index).value
                 Catch
                 End Try
             Next

@@ -95,6 +95,39 @@ Public Class MailPrintTests
         End Using
     End Sub
 
+    ' A grid that keeps its new-row placeholder (the default), unbound and bound to a table: the
+    ' totals go into the last row added, and closing takes both added rows away again.
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub PrintGridTotalsGoBelowTheRowsAndLeaveWithTheDialog(bound As Boolean)
+        Dim table As New DataTable()
+        table.Columns.Add("Name")
+        table.Columns.Add("Amount")
+        table.Rows.Add("Pen", "10")
+        table.Rows.Add("Ink", "5")
+        Dim grid As New DataGridView With {.BindingContext = New BindingContext()}
+        If bound Then
+            grid.DataSource = table
+        Else
+            grid.Columns.Add("Name", "Name")
+            grid.Columns.Add("Amount", "Amount")
+            grid.Rows.Add("Pen", "10")
+            grid.Rows.Add("Ink", "5")
+        End If
+        Dim totals As New DataGridView
+        totals.Columns.Add("Name", "Name")
+        totals.Columns.Add("Amount", "Amount")
+        totals.Rows.Add("Total", "15")
+        Using pg As New PrintGrid With {.PrintGridControl = grid, .PrintTotalGridControl = totals}
+            pg.Show()
+            Assert.Equal({"Ink", "", "Total"}, Enumerable.Range(1, 3).Select(Function(i) grid.Rows(i).Cells(0).Value & ""))
+            pg.Close()
+        End Using
+        Assert.Equal({"Pen", "Ink"}, grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(0).Value & ""))
+        If bound Then Assert.Equal(2, table.Rows.Count)
+    End Sub
+
     <Fact>
     Public Sub InvoiceDetailWritesThePropertyNamesAsKeysAndReadsBack()
         Dim inv As New InvoiceDetail With {.Version = "1.1", .DocDtls = New DocDtl With {.Typ = "INV", .No = "INV/7", .Dt = "01/04/2024"},
