@@ -336,7 +336,7 @@ Public Class ObvezaXLImpSet
             ' A setting saved before these fields existed has no rows to update. So the remaining
             ' rows switch to insert. Once switched, the flag stays on for every later group.
             If isIns = False Then
-                If _dtModify.Rows.Count < 33 Then
+                If _dtModify.Rows.Count < 34 Then
                     isIns = True
                 End If
             End If
@@ -346,7 +346,7 @@ Public Class ObvezaXLImpSet
             SaveImportSetting(isIns, sSetCode, "Party Category", TxtPrCategory.Text, 35)
 
             If isIns = False Then
-                If _dtModify.Rows.Count < 36 Then
+                If _dtModify.Rows.Count < 37 Then
                     isIns = True
                 End If
             End If

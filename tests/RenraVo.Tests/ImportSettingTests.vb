@@ -128,6 +128,26 @@ Public Class ImportSettingTests
             Sub(box) box.DialogResult = DialogResult.Yes)
     End Sub
 
+    ' A setting stored before the later fields existed, up to the party fields (33 rows) or up to
+    ' the party category (36 rows): changed with F4, it keeps the fields entered since.
+    <Theory>
+    <InlineData(33)>
+    <InlineData(36)>
+    Public Sub OlderSettingChangedKeepsTheFieldsAddedSince(stored As Integer)
+        Dim db = Firm()
+        db.ExecuteNonQuery("Insert Into WaM28 ( Col99, Col98, Col97, Col95 ) Select 'IMPXLSET5', Col98, Col97, Col95 From WaM28 Where Col99 = 'IMPXLSET0' And Col95 < " & stored)
+        Dim jet = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dir & "/Firm1/"
+        Using d As New ObvezaXLImpSet With {.Code = "IMPXLSET5", .FirmConStr = jet & "Firm1.mdb", .YearConStr = jet & "Yr1/WinAcc1.mdb", .DBProvider = "System.Data.OleDb", .ImpType = "S"}
+            d.Show()
+            d.TxtBillTypeLocal.xCodeValue = "S01"
+            d.TxtPrSalesman.Text = "40"
+            d.TxtSecUnit.Text = "41"
+            d.BtnSaveSettings.PerformClick()
+            Assert.Equal(DialogResult.OK, d.DialogResult)
+        End Using
+        Assert.Equal({"40", "41"}, {33, 36}.Select(Function(i) db.ExecuteScalar("Select Col97 From WaM28 Where Col99 = 'IMPXLSET5' And Col95 = " & i) & ""))
+    End Sub
+
     <Fact>
     Public Sub DBHelperCommitsAnInsertAndUpdateAndRollsBackAnotherOnTheFile()
         Dim db = Firm()
