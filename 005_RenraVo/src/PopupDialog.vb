@@ -80,8 +80,9 @@ Public Class PopupDialog
     End Sub
 
     Private Sub PopupDialog_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        ' This writes only the code back, not the text, and leaves the dialog open.
-        If (e.KeyCode = Keys.F4 Or e.KeyCode = Keys.Delete) Then
+        ' This writes only the code back, not the text, and leaves the dialog open. As on OK, an
+        ' empty list or a caller without a code column leaves the code unchanged.
+        If (e.KeyCode = Keys.F4 Or e.KeyCode = Keys.Delete) And GrdList.SelectedRows.Count > 0 And _CodeColumnName <> "" Then
             Try
                 _callerCtrl.xCodeValue = GrdList.Item(_CodeColumnName, GrdList.SelectedRows(0).Index).Value
             Catch ex As Exception
@@ -151,8 +152,8 @@ Public Class PopupDialog
 
         If Me.Bottom > f.Bottom Then
 
-            Me.Top = (f.Top + prnt.Y) - Me.Height + _callerCtrl.Height + 3
-            Me.Left = f.Left + _callerCtrl.Width + 2
+            Me.Top = prnt.Y - Me.Height + _callerCtrl.Height + 3
+            Me.Left = prnt.X + _callerCtrl.Width + 2
 
         End If
 

@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports RenraVo.DataAccess
@@ -146,6 +147,32 @@ Public Class ImportSettingTests
             Assert.Equal(DialogResult.OK, d.DialogResult)
         End Using
         Assert.Equal({"40", "41"}, {33, 36}.Select(Function(i) db.ExecuteScalar("Select Col97 From WaM28 Where Col99 = 'IMPXLSET5' And Col95 = " & i) & ""))
+    End Sub
+
+    ' A list box near the foot of its form: the list opens beside the box, its foot by the box's
+    ' foot. F4 or Del in the list, empty or with no code column, leaves the box's code as it was.
+    <Fact>
+    Public Sub PopupListOpensBesideABoxNearTheFootOfItsFormAndIgnoresKeysWithNothingToPick()
+        Using f As New Form With {.StartPosition = FormStartPosition.Manual, .Location = New Point(100, 400), .Size = New Size(1000, 200)}
+            Dim box As New TextBoxEX With {.Location = New Point(100, 120), .Width = 150, .xCodeValue = "S01"}
+            f.Controls.Add(box)
+            f.Show()
+            Dim table As New DataTable()
+            table.Columns.Add("Col99")
+            table.Columns.Add("Col98")
+            table.Rows.Add("S02", "Sales Gst Central")
+            Using p As New PopupDialog With {.CallerCtrl = box, .CodeColumnName = "Col99", .TextColumnName = "Col98", .ListDataSource = table}
+                p.Show()
+                Dim at = box.PointToScreen(Point.Empty)
+                Assert.Equal(New Point(at.X + box.Width + 2, at.Y + box.Height + 3), New Point(p.Left, p.Bottom))
+                p.CodeColumnName = Nothing
+                Raise(p, "OnKeyDown", New KeyEventArgs(Keys.F4))
+                table.Rows.Clear()
+                p.CodeColumnName = "Col99"
+                Raise(p, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+                Assert.Equal("S01", box.xCodeValue)
+            End Using
+        End Using
     End Sub
 
     <Fact>
