@@ -280,6 +280,7 @@ Public Class PrintGrid
                     ' The fill is inset by 1 on each side so it leaves the border line at the cell
                     ' edge untouched.
                     e.Graphics.FillRectangle(backBrush, CellPtrX + 1, CellPtrY + 1, col.Width - 1, PrintGridControl.ColumnHeadersHeight - 1)
+                    backBrush.Dispose()
 
                     If CboGridLineStyle.Text = "All" Then
                         e.Graphics.DrawRectangle(Pens.Black, CellPtrX, CellPtrY, col.Width, PrintGridControl.ColumnHeadersHeight)
@@ -315,7 +316,7 @@ Public Class PrintGrid
                             ' Centred text starts at the column midpoint less half the measured
                             ' width. A 100-wide column at x 100 with text 40 wide gives 100 + 50 -
                             ' 20 = 130.
-                            e.Graphics.DrawString(CellText, printFont, Brushes.Black, CellPtrX + col.Width \ 2 - CLng(e.Graphics.MeasureString(CellText, Me.Font, 1000).Width) \ 2, CellPtrY + 2)
+                            e.Graphics.DrawString(CellText, printFont, Brushes.Black, CellPtrX + col.Width \ 2 - CLng(e.Graphics.MeasureString(CellText, printFont, 1000).Width) \ 2, CellPtrY + 2)
                         End If
                     ElseIf strAlignment = DataGridViewContentAlignment.MiddleRight Or strAlignment = DataGridViewContentAlignment.TopRight Or strAlignment = DataGridViewContentAlignment.BottomRight Then
                         If e.Graphics.MeasureString(CellText, printFont, 1000).Width > col.Width Then
@@ -323,7 +324,7 @@ Public Class PrintGrid
                         Else
                             ' Right-aligned text ends at the column's right edge. With the same
                             ' column and text, x = 100 + 100 - 40 = 160.
-                            e.Graphics.DrawString(CellText, printFont, Brushes.Black, CellPtrX + col.Width - e.Graphics.MeasureString(CellText, Me.Font, 1000).Width, CellPtrY + 2)
+                            e.Graphics.DrawString(CellText, printFont, Brushes.Black, CellPtrX + col.Width - e.Graphics.MeasureString(CellText, printFont, 1000).Width, CellPtrY + 2)
                         End If
                     End If
                     CellPtrX += col.Width
@@ -344,6 +345,7 @@ Public Class PrintGrid
                         Dim backBrush As New System.Drawing.SolidBrush(PrintGridControl.ColumnHeadersDefaultCellStyle.BackColor)
 
                         e.Graphics.FillRectangle(backBrush, CellPtrX + 1, CellPtrY + 1, col.Width - 1, PrintGridControl.ColumnHeadersHeight - 1)
+                        backBrush.Dispose()
 
                         If CboGridLineStyle.Text = "All" Then
                             e.Graphics.DrawRectangle(Pens.Black, CellPtrX, CellPtrY, col.Width, PrintGridControl.ColumnHeadersHeight)
@@ -370,13 +372,13 @@ Public Class PrintGrid
                             If e.Graphics.MeasureString(CellText, printFont, 1000).Width > col.Width Then
                                 e.Graphics.DrawString(CellText, printFont, Brushes.Black, r1)
                             Else
-                                e.Graphics.DrawString(CellText, printFont, Brushes.Black, CellPtrX + col.Width \ 2 - CLng(e.Graphics.MeasureString(CellText, Me.Font, 1000).Width) \ 2, CellPtrY + 2)
+                                e.Graphics.DrawString(CellText, printFont, Brushes.Black, CellPtrX + col.Width \ 2 - CLng(e.Graphics.MeasureString(CellText, printFont, 1000).Width) \ 2, CellPtrY + 2)
                             End If
                         ElseIf strAlignment = DataGridViewContentAlignment.MiddleRight Or strAlignment = DataGridViewContentAlignment.TopRight Or strAlignment = DataGridViewContentAlignment.BottomRight Then
                             If e.Graphics.MeasureString(CellText, printFont, 1000).Width > col.Width Then
                                 e.Graphics.DrawString(CellText, printFont, Brushes.Black, r1)
                             Else
-                                e.Graphics.DrawString(CellText, printFont, Brushes.Black, CellPtrX + col.Width - e.Graphics.MeasureString(CellText, Me.Font, 1000).Width, CellPtrY + 2)
+                                e.Graphics.DrawString(CellText, printFont, Brushes.Black, CellPtrX + col.Width - e.Graphics.MeasureString(CellText, printFont, 1000).Width, CellPtrY + 2)
                             End If
                         End If
                         CellPtrX += col.Width
@@ -411,6 +413,7 @@ Public Class PrintGrid
                     Dim cellBackBrush As New System.Drawing.SolidBrush(PrintGridControl.Rows(Row0).DefaultCellStyle.BackColor)
 
                     e.Graphics.FillRectangle(cellBackBrush, CellPtrX + 1, CellPtrY + 1, col.Width - 1, PrintGridControl.Rows(Row0).Height - 1)
+                    cellBackBrush.Dispose()
                     If CboGridLineStyle.Text = "All" Then
                         e.Graphics.DrawRectangle(Pens.Black, CellPtrX, CellPtrY, col.Width, PrintGridControl.Rows(Row0).Height)
                     ElseIf CboGridLineStyle.Text = "Vertical" Then
@@ -469,16 +472,18 @@ Public Class PrintGrid
                         If e.Graphics.MeasureString(CellText, fontForCell, 1000).Width > col.Width Then
                             e.Graphics.DrawString(CellText, fontForCell, foreBrush, r1)
                         Else
-                            e.Graphics.DrawString(CellText, fontForCell, foreBrush, CellPtrX + col.Width \ 2 - CLng(e.Graphics.MeasureString(CellText, Me.Font, 1000).Width) \ 2, CellPtrY + 2)
+                            e.Graphics.DrawString(CellText, fontForCell, foreBrush, CellPtrX + col.Width \ 2 - CLng(e.Graphics.MeasureString(CellText, fontForCell, 1000).Width) \ 2, CellPtrY + 2)
                         End If
                     ElseIf strAlignment = DataGridViewContentAlignment.MiddleRight Or strAlignment = DataGridViewContentAlignment.TopRight Or strAlignment = DataGridViewContentAlignment.BottomRight Then
                         If e.Graphics.MeasureString(CellText, fontForCell, 1000).Width > col.Width Then
                             e.Graphics.DrawString(CellText, fontForCell, foreBrush, r1)
                         Else
-                            e.Graphics.DrawString(CellText, fontForCell, foreBrush, CellPtrX + col.Width - e.Graphics.MeasureString(CellText, Me.Font, 1000).Width, CellPtrY + 2)
+                            e.Graphics.DrawString(CellText, fontForCell, foreBrush, CellPtrX + col.Width - e.Graphics.MeasureString(CellText, fontForCell, 1000).Width, CellPtrY + 2)
                         End If
                     End If
 
+                    fontForCell.Dispose()
+                    foreBrush.Dispose()
                     CellPtrX += col.Width
                 End If
             Next col
@@ -487,8 +492,8 @@ Public Class PrintGrid
 
             CellPtrY += PrintGridControl.Rows(Row0).Height
             ' The test runs after the row is drawn, so a row that crosses the limit is printed
-            ' whole on this page, not split or moved.
-            If CellPtrY > bottomMargin Then
+            ' whole on this page, not split or moved. After the grid's last row no page follows.
+            If CellPtrY > bottomMargin And Row0 < PrintGridControl.RowCount - 1 Then
                 CellPtrX = Me.PrintDocument1.DefaultPageSettings.Margins.Left
                 CellPtrY = Me.PrintDocument1.DefaultPageSettings.Margins.Top
                 ' PrintPage is raised again while HasMorePages is True, and this field carries the
