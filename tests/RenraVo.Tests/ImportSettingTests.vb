@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports RenraVo.DataAccess
@@ -126,6 +127,52 @@ Public Class ImportSettingTests
                 Raise(CType(p, PopupDialog).GrdList, "OnKeyDown", New KeyEventArgs(Keys.Enter))
             End Sub,
             Sub(box) box.DialogResult = DialogResult.Yes)
+    End Sub
+
+    ' A setting stored before the later fields existed, up to the party fields (33 rows) or up to
+    ' the party category (36 rows): changed with F4, it keeps the fields entered since.
+    <Theory>
+    <InlineData(33)>
+    <InlineData(36)>
+    Public Sub OlderSettingChangedKeepsTheFieldsAddedSince(stored As Integer)
+        Dim db = Firm()
+        db.ExecuteNonQuery("Insert Into WaM28 ( Col99, Col98, Col97, Col95 ) Select 'IMPXLSET5', Col98, Col97, Col95 From WaM28 Where Col99 = 'IMPXLSET0' And Col95 < " & stored)
+        Dim jet = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dir & "/Firm1/"
+        Using d As New ObvezaXLImpSet With {.Code = "IMPXLSET5", .FirmConStr = jet & "Firm1.mdb", .YearConStr = jet & "Yr1/WinAcc1.mdb", .DBProvider = "System.Data.OleDb", .ImpType = "S"}
+            d.Show()
+            d.TxtBillTypeLocal.xCodeValue = "S01"
+            d.TxtPrSalesman.Text = "40"
+            d.TxtSecUnit.Text = "41"
+            d.BtnSaveSettings.PerformClick()
+            Assert.Equal(DialogResult.OK, d.DialogResult)
+        End Using
+        Assert.Equal({"40", "41"}, {33, 36}.Select(Function(i) db.ExecuteScalar("Select Col97 From WaM28 Where Col99 = 'IMPXLSET5' And Col95 = " & i) & ""))
+    End Sub
+
+    ' A list box near the foot of its form: the list opens beside the box, its foot by the box's
+    ' foot. F4 or Del in the list, empty or with no code column, leaves the box's code as it was.
+    <Fact>
+    Public Sub PopupListOpensBesideABoxNearTheFootOfItsFormAndIgnoresKeysWithNothingToPick()
+        Using f As New Form With {.StartPosition = FormStartPosition.Manual, .Location = New Point(100, 400), .Size = New Size(1000, 200)}
+            Dim box As New TextBoxEX With {.Location = New Point(100, 120), .Width = 150, .xCodeValue = "S01"}
+            f.Controls.Add(box)
+            f.Show()
+            Dim table As New DataTable()
+            table.Columns.Add("Col99")
+            table.Columns.Add("Col98")
+            table.Rows.Add("S02", "Sales Gst Central")
+            Using p As New PopupDialog With {.CallerCtrl = box, .CodeColumnName = "Col99", .TextColumnName = "Col98", .ListDataSource = table}
+                p.Show()
+                Dim at = box.PointToScreen(Point.Empty)
+                Assert.Equal(New Point(at.X + box.Width + 2, at.Y + box.Height + 3), New Point(p.Left, p.Bottom))
+                p.CodeColumnName = Nothing
+                Raise(p, "OnKeyDown", New KeyEventArgs(Keys.F4))
+                table.Rows.Clear()
+                p.CodeColumnName = "Col99"
+                Raise(p, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+                Assert.Equal("S01", box.xCodeValue)
+            End Using
+        End Using
     End Sub
 
     <Fact>
