@@ -76,7 +76,7 @@ Public Class RenraVoTests
         Sub Delete()
             OnKeyDown(New Windows.Forms.KeyEventArgs(Windows.Forms.Keys.Delete))
         End Sub
-        Sub Leave()
+        Sub Validate()
             OnValidated(EventArgs.Empty)
         End Sub
     End Class
@@ -88,7 +88,7 @@ Public Class RenraVoTests
         Try
             Using box As New DateBox With {.xInputType = TextBoxEX.InputType.DateOnly}
                 box.Text = "05/03/2024"
-                box.Leave()
+                box.Validate()
                 Assert.Equal("05/03/2024", box.Text)
                 ' A day past the end of the month gives way to one inside it.
                 Assert.Equal(2, Date.ParseExact(box.SetDate("30/02/2024"), "dd/MM/yyyy", Nothing).Month)
