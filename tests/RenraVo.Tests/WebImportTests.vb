@@ -49,10 +49,11 @@ Public Class WebImportTests
                                            o.DialogResult = DialogResult.OK
                                        Next
                                    End Sub
-        AddHandler f.Shown, Sub()
-                                steps()
-                                If f.DialogResult = DialogResult.None Then f.DialogResult = DialogResult.Cancel
-                            End Sub
+        ' steps run from the dialog's own message loop, as a user's click would
+        AddHandler f.Shown, Sub() f.BeginInvoke(New MethodInvoker(Sub()
+                                                                      steps()
+                                                                      If f.DialogResult = DialogResult.None Then f.DialogResult = DialogResult.Cancel
+                                                                  End Sub))
         Dim c = Threading.Thread.CurrentThread.CurrentCulture
         AddHandler Application.Idle, idle
         Try
@@ -67,12 +68,13 @@ Public Class WebImportTests
 
     ' Start's webimport: the dialog downloads the orders as it opens; then Save.
     Private Function Import(Optional type As ObvezaImport.ImportType = ObvezaImport.ImportType.SalesInvoice, Optional company As String = "SHOP1", Optional callback As Boolean = True) As List(Of String)
-        Dim f As New ObvezaImportEntryFromExcel With {.ConnectionStringFirm = Jet("Firm1.mdb"), .ConnectionStringYear = Jet("Yr1/WinAcc1.mdb"),
+        Using f As New ObvezaImportEntryFromExcel With {.ConnectionStringFirm = Jet("Firm1.mdb"), .ConnectionStringYear = Jet("Yr1/WinAcc1.mdb"),
             .FirmNumber = 1, .YearNumber = 1, .ImpType = type, .APIToDownloadData = If(company = "", "", Url & "orders"), .APIToCallBack = If(company = "" OrElse Not callback, "", Url & "callback/#RecID#"), .APICallerCompanyID = company}
-        Return Run(f, Sub()
-                          If f.BtnDisplay.Visible Then f.BtnDisplay.PerformClick()
-                          f.BtnSaveEntry.PerformClick()
-                      End Sub)
+            Return Run(f, Sub()
+                              If f.BtnDisplay.Visible Then f.BtnDisplay.PerformClick()
+                              f.BtnSaveEntry.PerformClick()
+                          End Sub)
+        End Using
     End Function
 
     ' record: voucher, amount; receipt journal, amount, account, words
