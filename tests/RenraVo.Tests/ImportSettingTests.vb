@@ -39,7 +39,20 @@ Public Class ImportSettingTests
                                            End If
                                        Next
                                    End Sub
-        RunDialog(f, AddressOf f.DoShowDialog, Sub() steps(f), idle, Sub(ex) failure = If(failure, ex))
+        AddHandler f.Shown, Sub()
+                                Try
+                                    steps(f)
+                                Catch ex As Exception
+                                    failure = If(failure, ex)
+                                End Try
+                                f.DialogResult = DialogResult.Cancel
+                            End Sub
+        AddHandler Application.Idle, idle
+        Try
+            f.DoShowDialog()
+        Finally
+            RemoveHandler Application.Idle, idle
+        End Try
         If failure IsNot Nothing Then Throw failure
         Assert.Empty(pending)
     End Sub

@@ -92,7 +92,20 @@ Public Class ImportTests
                 Next
             End Sub
         Using f As New ObvezaImportEntryFromExcel With {.ConnectionStringFirm = jet & "Firm1.mdb", .ConnectionStringYear = jet & "Yr1/WinAcc1.mdb", .FirmNumber = 1, .YearNumber = 1, .ImpType = type}
-            RunDialog(f, AddressOf f.DoShowDialog, Sub() steps(f), idle, Sub(ex) failure = ex)
+            AddHandler f.Shown, Sub()
+                                    Try
+                                        steps(f)
+                                    Catch ex As Exception
+                                        failure = ex
+                                    End Try
+                                    f.DialogResult = DialogResult.Cancel
+                                End Sub
+            AddHandler Application.Idle, idle
+            Try
+                f.DoShowDialog()
+            Finally
+                RemoveHandler Application.Idle, idle
+            End Try
         End Using
         If failure IsNot Nothing Then Throw failure
         Return said

@@ -49,14 +49,20 @@ Public Class WebImportTests
                                            o.DialogResult = DialogResult.OK
                                        Next
                                    End Sub
-        Dim c = Threading.Thread.CurrentThread.CurrentCulture, failure As Exception = Nothing
+        ' steps run from the dialog's own message loop, as a user's click would
+        AddHandler f.Shown, Sub() f.BeginInvoke(New MethodInvoker(Sub()
+                                                                      steps()
+                                                                      If f.DialogResult = DialogResult.None Then f.DialogResult = DialogResult.Cancel
+                                                                  End Sub))
+        Dim c = Threading.Thread.CurrentThread.CurrentCulture
+        AddHandler Application.Idle, idle
         Try
             Threading.Thread.CurrentThread.CurrentCulture = CultureInfo.DefaultThreadCurrentCulture
-            RunDialog(f, Sub() If TypeOf f Is ObvezaImport Then CType(f, ObvezaImport).ImportFromAPI() Else f.ShowDialog(), steps, idle, Sub(ex) failure = ex)
+            If TypeOf f Is ObvezaImport Then CType(f, ObvezaImport).ImportFromAPI() Else f.ShowDialog()
         Finally
+            RemoveHandler Application.Idle, idle
             Threading.Thread.CurrentThread.CurrentCulture = c
         End Try
-        If failure IsNot Nothing Then Throw failure
         Return texts
     End Function
 
