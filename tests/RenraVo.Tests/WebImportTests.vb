@@ -49,9 +49,15 @@ Public Class WebImportTests
                                            o.DialogResult = DialogResult.OK
                                        Next
                                    End Sub
-        ' steps run from the dialog's own message loop, as a user's click would
+        ' steps run from the dialog's own message loop, as a user's click would; their failure is
+        ' thrown again once the dialog has closed
+        Dim failure As Exception = Nothing
         AddHandler f.Shown, Sub() f.BeginInvoke(New MethodInvoker(Sub()
-                                                                      steps()
+                                                                      Try
+                                                                          steps()
+                                                                      Catch ex As Exception
+                                                                          failure = ex
+                                                                      End Try
                                                                       If f.DialogResult = DialogResult.None Then f.DialogResult = DialogResult.Cancel
                                                                   End Sub))
         Dim c = Threading.Thread.CurrentThread.CurrentCulture
@@ -63,6 +69,7 @@ Public Class WebImportTests
             RemoveHandler Application.Idle, idle
             Threading.Thread.CurrentThread.CurrentCulture = c
         End Try
+        If failure IsNot Nothing Then Throw failure
         Return texts
     End Function
 
