@@ -32,11 +32,9 @@ namespace BankingApiLibrary
                 client.Headers.Add("Authorization", "Bearer " + tokenValue);
                 client.QueryString.Add("DongelId", model.DongelId.ToString());
                 client.QueryString.Add("URN", model.URN);
-                HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = webResponseField;
-                response = fieldInfo.GetValue(client) as HttpWebResponse;
+                var response = webResponseField.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
                     if (response.StatusCode == HttpStatusCode.OK)
@@ -91,11 +89,9 @@ namespace BankingApiLibrary
                 client.QueryString.Add("URN", model.URN);
                 if (!string.IsNullOrEmpty(model.ALIASID))
                     client.QueryString.Add("ALIASID", model.ALIASID);
-                HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = webResponseField;
-                response = fieldInfo.GetValue(client) as HttpWebResponse;
+                var response = webResponseField.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
                     if (response.StatusCode == HttpStatusCode.OK)
@@ -127,11 +123,9 @@ namespace BankingApiLibrary
             client.QueryString.Add("CORPID", model.CORPID);
             client.QueryString.Add("USERID", model.USERID);
             client.QueryString.Add("URN", model.URN);
-            HttpWebResponse response;
             var result = client.UploadValues(url, "POST", client.QueryString);
             var resultString = Encoding.UTF8.GetString(result);
-            var fieldInfo = webResponseField;
-            response = fieldInfo.GetValue(client) as HttpWebResponse;
+            var response = webResponseField.GetValue(client) as HttpWebResponse;
             if (response != null)
             {
                 if (response.StatusCode == HttpStatusCode.OK)
@@ -161,11 +155,9 @@ namespace BankingApiLibrary
                 client.QueryString.Add("CORPID", model.CORPID);
                 client.QueryString.Add("USERID", model.USERID);
                 client.QueryString.Add("URN", model.URN);
-                HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = webResponseField;
-                response = fieldInfo.GetValue(client) as HttpWebResponse;
+                var response = webResponseField.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
                     if (response.StatusCode == HttpStatusCode.OK)
@@ -207,11 +199,7 @@ namespace BankingApiLibrary
                     wc.Headers["Authorization"] = "Bearer " + tokenValue;
                     var endPoint = baseUrl + "UpdateTransaction?reqId=" + reqId;
                     var json = wc.DownloadString(endPoint);
-                    var data = JsonConvert.DeserializeObject<TransactionMaster>(json);
-                    if (data != null)
-                        return data;
-                    else
-                        return null;
+                    return JsonConvert.DeserializeObject<TransactionMaster>(json);
                 }
             }
             catch (Exception ex)
@@ -239,15 +227,13 @@ namespace BankingApiLibrary
                 client.QueryString.Add("AMOUNT", Convert.ToString(model.AMOUNT, System.Globalization.CultureInfo.InvariantCulture));
                 client.QueryString.Add("CURRENCY", model.CURRENCY);
                 client.QueryString.Add("TXNTYPE", model.TXNTYPE);
-                client.QueryString.Add("OTP", model.OTP.ToString());
+                client.QueryString.Add("OTP", model.OTP);
                 client.QueryString.Add("PAYEENAME", model.PAYEENAME);
                 client.QueryString.Add("REMARKS", model.REMARKS);
                 client.QueryString.Add("CUSTOMERINDUCED", model.CUSTOMERINDUCED);
-                HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = webResponseField;
-                response = fieldInfo.GetValue(client) as HttpWebResponse;
+                var response = webResponseField.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
                     if (response.StatusCode == HttpStatusCode.OK)
@@ -284,11 +270,9 @@ namespace BankingApiLibrary
                 client.QueryString.Add("URN", model.URN);
                 client.QueryString.Add("UNIQUEID", model.UNIQUEID);
 
-                HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = webResponseField;
-                response = fieldInfo.GetValue(client) as HttpWebResponse;
+                var response = webResponseField.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
                     if (response.StatusCode == HttpStatusCode.OK)
@@ -325,11 +309,9 @@ namespace BankingApiLibrary
                 client.QueryString.Add("URN", model.URN);
                 client.QueryString.Add("UNIQUEID", model.UNIQUEID);
 
-                HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = webResponseField;
-                response = fieldInfo.GetValue(client) as HttpWebResponse;
+                var response = webResponseField.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
                     if (response.StatusCode == HttpStatusCode.OK)
@@ -365,11 +347,9 @@ namespace BankingApiLibrary
                 client.QueryString.Add("URN", model.URN);
                 client.QueryString.Add("ACCOUNTNO", model.ACCOUNTNO);
 
-                HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = webResponseField;
-                response = fieldInfo.GetValue(client) as HttpWebResponse;
+                var response = webResponseField.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
                     if (response.StatusCode == HttpStatusCode.OK)
@@ -407,11 +387,9 @@ namespace BankingApiLibrary
                 client.QueryString.Add("FROMDATE", model.FROMDATE.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture));
                 client.QueryString.Add("TODATE", model.TODATE.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture));
 
-                HttpWebResponse response;
                 var result = client.UploadValues(url, "POST", client.QueryString);
                 var resultString = Encoding.UTF8.GetString(result);
-                var fieldInfo = webResponseField;
-                response = fieldInfo.GetValue(client) as HttpWebResponse;
+                var response = webResponseField.GetValue(client) as HttpWebResponse;
                 if (response != null)
                 {
                     if (response.StatusCode == HttpStatusCode.OK)
@@ -444,11 +422,7 @@ namespace BankingApiLibrary
                     wc.Headers["Authorization"] = "Bearer " + tokenValue;
                     var endPoint = baseUrl + "GetDemo";
                     var json = wc.DownloadString(endPoint);
-                    var data = JsonConvert.DeserializeObject<BalanceStatementResponseModel>(json);
-                    if (data != null)
-                        return data;
-                    else
-                        return null;
+                    return JsonConvert.DeserializeObject<BalanceStatementResponseModel>(json);
                 }
             }
             catch (Exception ex)
