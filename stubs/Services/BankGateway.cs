@@ -1,4 +1,4 @@
-// Stands in for the bank gateway server that 001's BankingApiLibrary (AucXml.cs) calls:
+// Stands in for the bank gateway server that 001's BankingApiLibrary (BankingApi.cs) calls:
 // registrations, accounts with balances, OTPs, payments with UTR numbers, statuses,
 // callbacks, balances and statements, held in memory and computed from the requests.
 // CheckBankLicenses stands in for the licence server: it always refuses (false).

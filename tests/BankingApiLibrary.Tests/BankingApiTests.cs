@@ -18,7 +18,7 @@ namespace BankingApiLibrary.Tests
         public void Dispose() => Program.Stop();
     }
 
-    public class AucXmlTests : IClassFixture<GatewayFixture>
+    public class BankingApiTests : IClassFixture<GatewayFixture>
     {
         readonly Register register = new Register();
         readonly Transaction transaction = new Transaction();
