@@ -95,12 +95,10 @@ namespace ExportJSON
                     }
                 }
             }
-            catch (Exception er)
+            catch (Exception)
             {
-                er.Message.ToString();
-                val = new string[0,0];
                 // Every exception is swallowed and reported to the caller only as a null return.
-                return val = null;
+                return null;
             }
             return val;
         }
