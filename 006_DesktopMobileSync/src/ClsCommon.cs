@@ -27,15 +27,15 @@ namespace DesktopMobileSync
         public static OleDbConnection _YearConnection;
 
         //for MySql
-        public static MySqlConnection _pSeverConnection;
-        public static MySqlConnection _SeverConnection;
+        public static MySqlConnection _pServerConnection;
+        public static MySqlConnection _ServerConnection;
 
         public static string _RootPath;
         public static string _FirmPath;
         public static string _YearPath;
         public static string piFirmNo;
         public static int piYearNo;
-        public static string piDongalNo;
+        public static string piDongleNo;
 
         public static string _providerName;
         public static string mDatabaseServerName;
@@ -96,7 +96,7 @@ namespace DesktopMobileSync
             {
                 DataView dv;
                 dv = (dgv.DataSource as DataTable).DefaultView;
-                string stroupt = "";
+                string rowFilter = "";
 
                 if (TextToSearch.Length == 0)
                 {
@@ -107,28 +107,28 @@ namespace DesktopMobileSync
                 for (int i = 0; i < dgv.ColumnCount; i++)
                 {
                     if (dgv.Columns[i].ValueType == typeof(System.String))
-                        if (stroupt == "")
-                            stroupt = dgv.Columns[i].Name + " like '%" + TextToSearch.Replace("'", "''") + "%'";
+                        if (rowFilter == "")
+                            rowFilter = dgv.Columns[i].Name + " like '%" + TextToSearch.Replace("'", "''") + "%'";
                         else
-                            stroupt = stroupt + " OR " + dgv.Columns[i].Name + " like '%" + TextToSearch.Replace("'", "''") + "%'";
+                            rowFilter = rowFilter + " OR " + dgv.Columns[i].Name + " like '%" + TextToSearch.Replace("'", "''") + "%'";
                     else if (dgv.Columns[i].ValueType == typeof(double))
                     {
                         if (IsNumeric(TextToSearch))
                         {
-                            if (stroupt == "")
-                                stroupt = dgv.Columns[i].Name + " = " + TextToSearch;
+                            if (rowFilter == "")
+                                rowFilter = dgv.Columns[i].Name + " = " + TextToSearch;
                             else
-                                stroupt = stroupt + " OR " + dgv.Columns[i].Name + " = " + TextToSearch;
+                                rowFilter = rowFilter + " OR " + dgv.Columns[i].Name + " = " + TextToSearch;
                         }
                     }
                     else if (dgv.Columns[i].ValueType == typeof(Int32))
                     {
                         if (IsNumeric(TextToSearch))
                         {
-                            if (stroupt == "")
-                                stroupt = dgv.Columns[i].Name + " = " + TextToSearch;
+                            if (rowFilter == "")
+                                rowFilter = dgv.Columns[i].Name + " = " + TextToSearch;
                             else
-                                stroupt = stroupt + " OR " + dgv.Columns[i].Name + " = " + TextToSearch;
+                                rowFilter = rowFilter + " OR " + dgv.Columns[i].Name + " = " + TextToSearch;
                         }
                     }
                     else if (dgv.Columns[i].ValueType == typeof(DateTime))
@@ -136,14 +136,14 @@ namespace DesktopMobileSync
 
                         if (IsDate(TextToSearch))
                         {
-                            if (stroupt == "")
-                                stroupt = dgv.Columns[i].Name + " = '" + TextToSearch + "'";
+                            if (rowFilter == "")
+                                rowFilter = dgv.Columns[i].Name + " = '" + TextToSearch + "'";
                             else
-                                stroupt = stroupt + " OR " + dgv.Columns[i].Name + " = '" + TextToSearch + "'";
+                                rowFilter = rowFilter + " OR " + dgv.Columns[i].Name + " = '" + TextToSearch + "'";
                         }
                     }
                 }
-                dv.RowFilter = stroupt;
+                dv.RowFilter = rowFilter;
                 return TextToSearch;
             }
             catch (Exception)
@@ -178,15 +178,14 @@ namespace DesktopMobileSync
         public static void LoadServerSetting()
         {
             string[] args = Environment.GetCommandLineArgs();
-            piFirmNo = Convert.ToString(args[1]);
+            piFirmNo = args[1];
             piYearNo = Convert.ToInt32(args[2]);
-            piDongalNo = Convert.ToString(args[3]);
+            piDongleNo = args[3];
 
-            string[] values = null;
-            values = ReadPHP(System.Configuration.ConfigurationManager.AppSettings["DbDetailsUrl"] ?? "https://dbconfig.example/DbDetails.php?DBDet=MobileDB").Split(new string[] { "," }, StringSplitOptions.None);
+            string[] values = ReadPHP(System.Configuration.ConfigurationManager.AppSettings["DbDetailsUrl"] ?? "https://dbconfig.example/DbDetails.php?DBDet=MobileDB").Split(new string[] { "," }, StringSplitOptions.None);
 
             pDatabaseName = "kuber_erp_maindb";
-            mDatabaseName = "km_" + piDongalNo + "_" + piFirmNo;
+            mDatabaseName = "km_" + piDongleNo + "_" + piFirmNo;
             mDatabaseUsername = values[1];
             mDatabasePassword = values[2];
             mDatabaseServerName = values[3];
@@ -199,13 +198,13 @@ namespace DesktopMobileSync
         {
             try
             {
-                _SeverConnection = new MySqlConnection();
-                _SeverConnection.ConnectionString = s_ConnectionString;
-                _SeverConnection.Open();
+                _ServerConnection = new MySqlConnection();
+                _ServerConnection.ConnectionString = s_ConnectionString;
+                _ServerConnection.Open();
 
-                _pSeverConnection = new MySqlConnection();
-                _pSeverConnection.ConnectionString = p_ConnectionString;
-                _pSeverConnection.Open();
+                _pServerConnection = new MySqlConnection();
+                _pServerConnection.ConnectionString = p_ConnectionString;
+                _pServerConnection.Open();
             }
             catch (Exception ex)
             {
@@ -217,8 +216,7 @@ namespace DesktopMobileSync
         public static MySqlTransaction mySqlTransaction()
         {
             GetConnection();
-            MySqlTransaction mySqlTransaction = _SeverConnection.BeginTransaction();
-            return mySqlTransaction;
+            return _ServerConnection.BeginTransaction();
         }
 
         public static void mySqlCommitTransaction(MySqlTransaction mySqlTransaction)
@@ -227,9 +225,8 @@ namespace DesktopMobileSync
             {
                 mySqlTransaction.Commit();
             }
-            mySqlTransaction = null;
-            if (_SeverConnection != null) _SeverConnection.Close();
-            if (_pSeverConnection != null) _pSeverConnection.Close();
+            if (_ServerConnection != null) _ServerConnection.Close();
+            if (_pServerConnection != null) _pServerConnection.Close();
         }
 
         public static void mySqlRollBackTransaction(MySqlTransaction mySqlTransaction)
@@ -238,9 +235,8 @@ namespace DesktopMobileSync
             {
                 mySqlTransaction.Rollback();
             }
-            mySqlTransaction = null;
-            if (_SeverConnection != null) _SeverConnection.Close();
-            if (_pSeverConnection != null) _pSeverConnection.Close();
+            if (_ServerConnection != null) _ServerConnection.Close();
+            if (_pServerConnection != null) _pServerConnection.Close();
         }
         #endregion
 
@@ -248,8 +244,7 @@ namespace DesktopMobileSync
         public static OleDbTransaction oleDbInitTransaction(DBTypeConn dBType)
         {
             GetConnection(dBType);
-            OleDbTransaction oleDbTransaction = _Connection.BeginTransaction();
-            return oleDbTransaction;
+            return _Connection.BeginTransaction();
         }
 
         public static void oleDbCommitTransaction(OleDbTransaction oleDbTransaction)
@@ -258,7 +253,6 @@ namespace DesktopMobileSync
             {
                 oleDbTransaction.Commit();
             }
-            oleDbTransaction = null;
             _Connection.Close();
         }
 
@@ -268,7 +262,6 @@ namespace DesktopMobileSync
             {
                 oleDbTransaction.Rollback();
             }
-            oleDbTransaction = null;
             _Connection.Close();
         }
         #endregion
@@ -278,8 +271,7 @@ namespace DesktopMobileSync
         public static MySqlTransaction MySqlDbInitTransaction()
         {
             GetConnection();
-            MySqlTransaction mySqlDbTransaction = _SeverConnection.BeginTransaction();
-            return mySqlDbTransaction;
+            return _ServerConnection.BeginTransaction();
         }
 
         public static void MySqlDbCommitTransaction(MySqlTransaction mySqlDbTransaction)
@@ -289,11 +281,11 @@ namespace DesktopMobileSync
                 mySqlDbTransaction.Commit();
             }
 
-            if (_SeverConnection != null)
-                _SeverConnection.Close();
+            if (_ServerConnection != null)
+                _ServerConnection.Close();
 
-            if (_pSeverConnection != null)
-                _pSeverConnection.Close();
+            if (_pServerConnection != null)
+                _pServerConnection.Close();
         }
 
         public static void MySqlDbRollBackTransaction(MySqlTransaction mySqlDbTransaction)
@@ -302,11 +294,11 @@ namespace DesktopMobileSync
             {
                 mySqlDbTransaction.Rollback();
             }
-            if (_SeverConnection != null)
-                _SeverConnection.Close();
+            if (_ServerConnection != null)
+                _ServerConnection.Close();
 
-            if (_pSeverConnection != null)
-                _pSeverConnection.Close();
+            if (_pServerConnection != null)
+                _pServerConnection.Close();
         }
         #endregion
 
@@ -333,7 +325,6 @@ namespace DesktopMobileSync
                 if (dataStream != null)
                     dataStream.Close();
             }
-            return null;
         }
 
         public static void GetConnection(DBTypeConn CommandType)
@@ -341,7 +332,7 @@ namespace DesktopMobileSync
             try
             {
                 string[] args = Environment.GetCommandLineArgs();
-                piFirmNo = Convert.ToString(args[1]);
+                piFirmNo = args[1];
                 piYearNo = Convert.ToInt32(args[2]);
                 switch (CommandType)
                 {
@@ -473,9 +464,9 @@ namespace DesktopMobileSync
                     GetConnection();
 
                     if (IsMain)
-                        cmd.Connection = _pSeverConnection;
+                        cmd.Connection = _pServerConnection;
                     else
-                        cmd.Connection = _SeverConnection;
+                        cmd.Connection = _ServerConnection;
                 }
 
                 cmd.ExecuteNonQuery();
@@ -489,8 +480,8 @@ namespace DesktopMobileSync
             {
                 if (transaction == null)
                 {
-                    _pSeverConnection.Close();
-                    _SeverConnection.Close();
+                    _pServerConnection.Close();
+                    _ServerConnection.Close();
                 }
 
             }
@@ -502,9 +493,9 @@ namespace DesktopMobileSync
             {
                 GetConnection();
                 if (IsMain)
-                    cmd.Connection = _pSeverConnection;
+                    cmd.Connection = _pServerConnection;
                 else
-                    cmd.Connection = _SeverConnection;
+                    cmd.Connection = _ServerConnection;
 
                 cmd.ExecuteNonQuery();
             }
@@ -514,8 +505,8 @@ namespace DesktopMobileSync
             }
             finally
             {
-                _pSeverConnection.Close();
-                _SeverConnection.Close();
+                _pServerConnection.Close();
+                _ServerConnection.Close();
             }
         }
 
@@ -537,8 +528,8 @@ namespace DesktopMobileSync
             {
                 if (mySqlTransaction == null)
                 {
-                    _pSeverConnection.Close();
-                    _SeverConnection.Close();
+                    _pServerConnection.Close();
+                    _ServerConnection.Close();
                 }
             }
         }
@@ -565,8 +556,8 @@ namespace DesktopMobileSync
             {
                 if (mySqlTransaction == null)
                 {
-                    _pSeverConnection.Close();
-                    _SeverConnection.Close();
+                    _pServerConnection.Close();
+                    _ServerConnection.Close();
                 }
             }
         }
@@ -576,11 +567,11 @@ namespace DesktopMobileSync
             try
             {
                 GetConnection();
-                MySqlDataAdapter dataAdapter = new MySqlDataAdapter();
+                MySqlDataAdapter dataAdapter;
                 if (IsMainDB)
-                    dataAdapter = new MySqlDataAdapter(commandText, _pSeverConnection);
+                    dataAdapter = new MySqlDataAdapter(commandText, _pServerConnection);
                 else
-                    dataAdapter = new MySqlDataAdapter(commandText, _SeverConnection);
+                    dataAdapter = new MySqlDataAdapter(commandText, _ServerConnection);
                 DataTable dataTable = new DataTable();
                 dataAdapter.Fill(dataTable);
                 return dataTable;
@@ -591,11 +582,11 @@ namespace DesktopMobileSync
             }
             finally
             {
-                if (_pSeverConnection != null)
-                    _pSeverConnection.Close();
+                if (_pServerConnection != null)
+                    _pServerConnection.Close();
 
-                if (_SeverConnection != null)
-                    _SeverConnection.Close();
+                if (_ServerConnection != null)
+                    _ServerConnection.Close();
             }
         }
 
@@ -640,7 +631,7 @@ namespace DesktopMobileSync
 
                 CreateCSVfile(dTable, path);
 
-                MySqlBulkLoader bulkLoader = new MySqlBulkLoader(_SeverConnection);
+                MySqlBulkLoader bulkLoader = new MySqlBulkLoader(_ServerConnection);
                 bulkLoader.TableName = sTableName;
                 bulkLoader.FieldTerminator = ",";
                 bulkLoader.LineTerminator = "\\r\\n";

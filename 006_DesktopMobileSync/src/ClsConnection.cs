@@ -20,7 +20,7 @@ namespace DesktopMobileSync
 
         #endregion Fields
 
-        #region default constructure
+        #region default constructor
 
         public ClsConnection(string connectionString, DBType dbType)
         {
@@ -28,7 +28,7 @@ namespace DesktopMobileSync
             _Connection = GetConnection(_ConnectionString, dbType);
         }
 
-        #endregion default constructure
+        #endregion default constructor
 
         #region IDbConnection
         public IDbConnection GetConnection(string connectionString, DBType dbType)

@@ -62,18 +62,18 @@ namespace DesktopMobileSync
             command.Parameters.Add(parameter);
         }
 
-        public static void UploadProduct(bool UpdateRete)
+        public static void UploadProduct(bool UpdateRate)
         {
             try
             {
                 DataTable itemdt;
                 string prodmasterDelString = "DELETE FROM prodmaster WHERE d_id = " + _DongleID.ToString() + " AND firm_id = " + _FirmNo.ToString();
-                _MySqlMainDB.ExecuteNonQuery(prodmasterDelString, null); string ColSalRateField = (UpdateRete == true ? "Col93" : "0");
+                _MySqlMainDB.ExecuteNonQuery(prodmasterDelString, null); string ColSalRateField = (UpdateRate ? "Col93" : "0");
                 itemdt = _YearDB.ExecuteDataTable("Select Col99," + _DongleID.ToString() + " as d_id," + _FirmNo.ToString() + " As firm_id, Col98, Col89, Col88, Col87, Col86, Col85, Col84, " + ColSalRateField + ", Col80, 2 As status FROM WaM20 Where ColActive = 0 Order By Col98", "", null);
                 if (itemdt == null) return;
                 if (itemdt.Rows.Count == 0) return;
                 string[] coldetail = new string[] { "ColID", "d_id", "firm_id", "ColName", "ColGrpID", "ColGrpName", "ColCatID", "ColCatName", "ColTypID", "ColTypName", "ColSalRate", "ColOpStk", "status" };
-                var result = _MySqlMainDB.InsertDataTableToDatabase(itemdt, "prodmaster", coldetail, 0);
+                _MySqlMainDB.InsertDataTableToDatabase(itemdt, "prodmaster", coldetail, 0);
             }
             catch (Exception)
             {
@@ -124,14 +124,14 @@ namespace DesktopMobileSync
         {
             try
             {
-                DataTable Itemdt;
+                DataTable partydt;
                 string partymasterDelString = "DELETE FROM partymaster WHERE d_id = " + _DongleID.ToString() + " AND firm_id = " + _FirmNo.ToString();
                 _MySqlMainDB.ExecuteNonQuery(partymasterDelString, null);
-                Itemdt = _YearDB.ExecuteDataTable("SELECT Col99, " + _DongleID.ToString() + " AS d_id, " + _FirmNo.ToString() + " AS firm_id, Col98, Col75 + ' ' + Col74 + ' ' + Col73, Col89, Col88, Col87, " + "Col86, Col82, Col80, Col092 FROM WaM02 Where Col92 = 'PR' AND Val( ColActive & '' ) = 0 Order By Col98", "", null);
-                if (Itemdt == null) return;
-                if (Itemdt.Rows.Count == 0) return;
+                partydt = _YearDB.ExecuteDataTable("SELECT Col99, " + _DongleID.ToString() + " AS d_id, " + _FirmNo.ToString() + " AS firm_id, Col98, Col75 + ' ' + Col74 + ' ' + Col73, Col89, Col88, Col87, " + "Col86, Col82, Col80, Col092 FROM WaM02 Where Col92 = 'PR' AND Val( ColActive & '' ) = 0 Order By Col98", "", null);
+                if (partydt == null) return;
+                if (partydt.Rows.Count == 0) return;
                 string[] coldetail = new string[] { "ColID", "d_id", "firm_id", "ColName", "ColAddress", "ColCityID", "ColCityName", "ColAreaID", "ColAreaName", "ColMobNo", "ColOpBal", "ColAccType" };
-                var result = _MySqlMainDB.InsertDataTableToDatabase(Itemdt, "partymaster", coldetail, 0);
+                _MySqlMainDB.InsertDataTableToDatabase(partydt, "partymaster", coldetail, 0);
             }
             catch (Exception ex)
             {

@@ -17,7 +17,7 @@ namespace DesktopMobileSync
                 ClsPubs._YearDB = new ClsConnection(ClsCommon._Connection.ConnectionString, ClsConnection.DBType.MsAccess);
                 ClsPubs._FirmNo = Convert.ToInt32(ClsCommon.piFirmNo);
                 ClsPubs._YearNo = ClsCommon.piYearNo;
-                ClsPubs._DongleID = Convert.ToInt32(ClsCommon.piDongalNo);
+                ClsPubs._DongleID = Convert.ToInt32(ClsCommon.piDongleNo);
                 ClsPubs.UploadProduct(true);
                 ClsPubs.UploadSalesMan();
                 ClsPubs.UploadParty();
