@@ -52,11 +52,11 @@ namespace BankingApiLibrary.Tests
             transaction.BalanceFetch(new BalanceInqueryModel { CORPID = user.CORPID, USERID = user.USERID, URN = user.URN, ACCOUNTNO = account }).EFFECTIVEBAL;
 
         [Fact]
-        public void B1_CheckLicensesIsRefused() =>
+        public void CheckLicensesIsRefused() =>
             Assert.False(register.CheckLicenses(new BankingLicenseModel { DongelId = "42", URN = "URN1" }));
 
         [Fact]
-        public void B2_NewRegisterOnceOnly()
+        public void NewRegisterOnceOnly()
         {
             var user = NewUser();
             var first = register.NewRegister(user);
@@ -65,14 +65,14 @@ namespace BankingApiLibrary.Tests
         }
 
         [Fact]
-        public void B3_RegisterStatus()
+        public void RegisterStatus()
         {
             Assert.Equal("Registered", register.RegisterStatus(Registered()).Status);
             Assert.Equal("FAILURE", register.RegisterStatus(NewUser()).Response);
         }
 
         [Fact]
-        public void B4_RegisterCallBack()
+        public void RegisterCallBack()
         {
             var user = Registered();
             var master = register.RegisterCallBack(user.USERID);
@@ -82,7 +82,7 @@ namespace BankingApiLibrary.Tests
         }
 
         [Fact]
-        public void B5_DeRegisterEndsTheRegistration()
+        public void DeRegisterEndsTheRegistration()
         {
             var user = Registered();
             Assert.Equal("SUCCESS", register.DeRegister(user).Response);
@@ -91,14 +91,14 @@ namespace BankingApiLibrary.Tests
         }
 
         [Fact]
-        public void B6_GenerateOTPForRegisteredUsersOnly()
+        public void GenerateOTPForRegisteredUsersOnly()
         {
             Assert.True(transaction.GenerateOTP(Payment(Registered())).Status);
             Assert.Equal("FAILURE", transaction.GenerateOTP(Payment(NewUser())).RESPONSE);
         }
 
         [Fact]
-        public void B7_MakeTransactionMovesMoneyWithTheRightOtpOnly()
+        public void MakeTransactionMovesMoneyWithTheRightOtpOnly()
         {
             var user = Registered();
             double debit = Balance(user, "111"), credit = Balance(user, "222");
@@ -121,7 +121,7 @@ namespace BankingApiLibrary.Tests
         }
 
         [Fact]
-        public void B8_B9_TransactionStatusAndCallBack()
+        public void TransactionStatusAndCallBack()
         {
             var user = Registered();
             var payment = Payment(user);
@@ -133,10 +133,10 @@ namespace BankingApiLibrary.Tests
         }
 
         [Fact]
-        public void B10_BalanceFetch() => Assert.Equal(75, Balance(Registered(), "444"));
+        public void BalanceFetch() => Assert.Equal(75, Balance(Registered(), "444"));
 
         [Fact]
-        public void B11_BankStatementHoldsTheRecordsBetweenTheDates()
+        public void BankStatementHoldsTheRecordsBetweenTheDates()
         {
             var user = Registered();
             var paid = Pay(Payment(user, amount: 3));
@@ -155,7 +155,7 @@ namespace BankingApiLibrary.Tests
         }
 
         [Fact]
-        public void B12_Demo()
+        public void Demo()
         {
             var demo = transaction.Demo();
             Assert.Equal(new[] { "SUCCESS", "111" }, new[] { demo.Response, demo.ACCOUNTNO });
