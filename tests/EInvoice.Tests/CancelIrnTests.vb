@@ -1,7 +1,7 @@
 Imports Newtonsoft.Json
 
-' E1 (002) and E2 (003): a cancel-IRN reply read into each part's CancelIRNResp, whose
-' ErrorDetails hold 005's ErrorDetail.
+' A cancel-IRN reply read into 002's and 003's CancelIRNResp, whose ErrorDetails hold 005's
+' ErrorDetail.
 Public Class CancelIrnTests
 
     Private Const Success As String = "{""Status"":""1"",""Data"":{""Irn"":""a5c1"",""CancelDate"":""2020-05-31 13:26:00""},""ErrorDetails"":null}"
