@@ -6,11 +6,6 @@ Partial Public Class ObvezaImportEntryFromExcel
     Inherits System.Windows.Forms.Form
     Implements ObvezaImport
 
-#Region "Variable Enum Declaration"
-
-
-#End Region
-
 #Region "SaveT53"
 
     Private Sub SaveT53(ByVal i As Integer, ByVal Col99 As String, ByVal DocDate As String, ByVal iSeq As Integer)

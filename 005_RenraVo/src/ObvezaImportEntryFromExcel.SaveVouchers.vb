@@ -1,15 +1,9 @@
 Imports RenraVo.DataAccess
-Imports OBVEZAImportEntry.CommonFunctions
 Imports Newtonsoft.Json
-
-Imports TallyXMLConversion
 
 Partial Public Class ObvezaImportEntryFromExcel
     Inherits System.Windows.Forms.Form
 
-#Region "Variable Declaration For ALL Functions OF AllFunction.vb"
-
-#End Region
 #Region "Save ENT51 WHERE Voucher Billwise Detail"
     ''' <summary>
     ''' Writes the voucher header row into WaT51 for grid row i. It also copies the key header

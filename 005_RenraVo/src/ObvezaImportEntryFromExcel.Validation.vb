@@ -1,7 +1,5 @@
 Imports RenraVo.Wait
-Imports MyLib
 Imports System.Drawing.Printing
-Imports Microsoft.Office.Interop
 Imports System.Drawing
 Imports Newtonsoft.Json
 Partial Public Class ObvezaImportEntryFromExcel
