@@ -65,7 +65,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                 MsgBox("Entry With Error Can't Import Modify Excel File And Try Again")
             Else
 
-                CheckUnchekItem(i)
+                CheckUncheckItem(i)
 
             End If
         End If
@@ -77,7 +77,7 @@ Partial Public Class ObvezaImportEntryFromExcel
     ''' always matches itself. Each row flips on its own, so a group that was partly marked stays
     ''' mixed.
     ''' </summary>
-    Private Sub CheckUnchekItem(rowIndex As Integer)
+    Private Sub CheckUncheckItem(rowIndex As Integer)
         For i As Integer = 0 To GrdDisplay.RowCount - 1
             ' Appending "" turns empty (Nothing) cells into "", so two empty cells compare equal.
             If GrdDisplay("ColVouDate", GrdDisplay.Rows(i).Index).Value & "" = GrdDisplay("ColVouDate", GrdDisplay.Rows(rowIndex).Index).Value & "" And _

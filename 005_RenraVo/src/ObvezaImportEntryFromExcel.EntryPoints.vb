@@ -383,7 +383,7 @@ Partial Public Class ObvezaImportEntryFromExcel
     End Sub
 
     Private Sub BtnDisplay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnDisplay.Click
-        Dim ExeclFileExt As String
+        Dim ExcelFileExt As String
         If _IsFromAPI Then
             ' Without a download address from the selected setting nothing is requested.
             If _APIToDownloadData = "" Then
@@ -405,13 +405,13 @@ Partial Public Class ObvezaImportEntryFromExcel
                 MsgBox("No any setting selected " & vbCrLf & "Select setting and try again", , "")
             Else
                 ExcelFilePath = LblExcelFilePath.Text
-                ExeclFileExt = System.IO.Path.GetExtension(ExcelFilePath)
+                ExcelFileExt = System.IO.Path.GetExtension(ExcelFilePath)
                 ' .xlsx opens through ACE 12.0 and .xls through Jet 4.0, and any other extension
                 ' is refused. HDR=Yes takes the first row as column names. IMEX=1, set only for
                 ' .xls, reads mixed-type columns as text.
-                If ExeclFileExt.ToLower = ".xlsx" Then
+                If ExcelFileExt.ToLower = ".xlsx" Then
                     ExcelConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & ExcelFilePath & ";Extended Properties='Excel 12.0 Xml;HDR=Yes'"
-                ElseIf ExeclFileExt.ToLower = ".xls" Then
+                ElseIf ExcelFileExt.ToLower = ".xls" Then
                     ExcelConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & ExcelFilePath & ";Extended Properties='Excel 8.0;HDR=Yes;IMEX=1'; "
                 Else
                     MsgBox("Invalid File", , "")

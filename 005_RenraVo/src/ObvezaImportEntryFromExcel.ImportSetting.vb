@@ -326,13 +326,13 @@ Partial Public Class ObvezaImportEntryFromExcel
     ''' The target must be empty on entry. Row i of the source is written to Rows(i) of the target,
     ''' so existing rows would be overwritten and the new rows left blank.
     ''' </summary>
-    Private Function MapDataTable(ByVal dtSource As DataTable, ByVal dtTargate As DataTable) As DataTable
+    Private Function MapDataTable(ByVal dtSource As DataTable, ByVal dtTarget As DataTable) As DataTable
         With dtSource
             ' Every source column read without a Contains check is required. A missing one throws
             ' ArgumentException and stops the whole mapping.
             For i As Integer = 0 To .Rows.Count - 1
-                dtTargate.Rows.Add()
-                With dtTargate.Rows(i)
+                dtTarget.Rows.Add()
+                With dtTarget.Rows(i)
                     ' Every downloaded row starts out selected.
                     .Item("ColSel") = "*"
                     .Item("ColRecordID") = dtSource.Rows(i).Item("RecordID")
@@ -410,7 +410,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                     .Item("ReceiptRemark") = dtSource.Rows(i).Item("ReceiptRemark")
                 End With
             Next
-            Return dtTargate
+            Return dtTarget
         End With
 
     End Function

@@ -9,8 +9,8 @@ Partial Public Class ObvezaImportEntryFromExcel
 #Region "SaveT53"
 
     Private Sub SaveT53(ByVal i As Integer, ByVal Col99 As String, ByVal DocDate As String, ByVal iSeq As Integer)
-        Dim iProdID As String
-        iProdID = "ID" & RetLastCode("OTH")
+        Dim strUnqID As String
+        strUnqID = "ID" & RetLastCode("OTH")
         Dim Pcol As New DBParameterCollection
         Pcol.Add(New DBParameter("@Col99", Col99))
         ' CDate parses with the current culture and throws on text it cannot read. The date is
@@ -35,7 +35,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         Pcol.Add(New DBParameter("@Col95B", 0))
         Pcol.Add(New DBParameter("@Col95D", Val(GrdDisplay.Item("ColSecUnit", GrdDisplay.Rows(i).Index).Value)))
         Pcol.Add(New DBParameter("@Col54", 0))
-        Pcol.Add(New DBParameter("@ColID", iProdID))
+        Pcol.Add(New DBParameter("@ColID", strUnqID))
         Pcol.Add(New DBParameter("@ColPendC", 0))
         Pcol.Add(New DBParameter("@Col95DB", 0))
         ' Appending an empty string hands Val text even for a null cell, which gives 0. Val reads
@@ -144,24 +144,24 @@ Partial Public Class ObvezaImportEntryFromExcel
             End If
 
             If xlExpLess <> "" Then
-                Dim bb As Integer
+                Dim iLessCntr As Integer
                 ' The text after the first three characters must convert to an integer, because it
                 ' selects the ExpA and ExpX columns. A suffix of 1900 reads ExpA1900 and ExpX1900,
                 ' and non-numeric text throws on conversion.
-                bb = xlExpLess.Substring(3)
-                If dTmp.Rows(0).Item("ExpA" & bb) <> 0 Then
-                    clsComEnt.VoucherAccountCode = dTmp.Rows(0).Item("ExpX" & bb)
-                    clsComEnt.VoucherAmount = Math.Round(dTmp.Rows(0).Item("ExpA" & bb), 2)
+                iLessCntr = xlExpLess.Substring(3)
+                If dTmp.Rows(0).Item("ExpA" & iLessCntr) <> 0 Then
+                    clsComEnt.VoucherAccountCode = dTmp.Rows(0).Item("ExpX" & iLessCntr)
+                    clsComEnt.VoucherAmount = Math.Round(dTmp.Rows(0).Item("ExpA" & iLessCntr), 2)
                     clsComEnt.EntrySequence += 1
                     SaveLedgerInfo(clsComEnt)
                 End If
             End If
             If xlExpAdd <> "" Then
-                Dim bb As Integer
-                bb = xlExpAdd.Substring(3)
-                If dTmp.Rows(0).Item("ExpA" & bb) <> 0 Then
-                    clsComEnt.VoucherAccountCode = dTmp.Rows(0).Item("ExpX" & bb)
-                    clsComEnt.VoucherAmount = Math.Round(dTmp.Rows(0).Item("ExpA" & bb), 2)
+                Dim iAddCntr As Integer
+                iAddCntr = xlExpAdd.Substring(3)
+                If dTmp.Rows(0).Item("ExpA" & iAddCntr) <> 0 Then
+                    clsComEnt.VoucherAccountCode = dTmp.Rows(0).Item("ExpX" & iAddCntr)
+                    clsComEnt.VoucherAmount = Math.Round(dTmp.Rows(0).Item("ExpA" & iAddCntr), 2)
                     clsComEnt.EntrySequence += 1
                     SaveLedgerInfo(clsComEnt)
                 End If

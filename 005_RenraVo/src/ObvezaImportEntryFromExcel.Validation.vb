@@ -419,7 +419,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                     ' Duplicates from an API import are unselected without an error message. From
                     ' the form they are reported as errors.
                     If _IsFromAPI Then
-                        CheckUnchekItem(intRow)
+                        CheckUncheckItem(intRow)
                     Else
                         strError = strError & " Duplicate Entry"
                     End If
@@ -430,7 +430,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                     ' A row with any message is unchecked and flags the whole run as having
                     ' errors.
                     GrdDisplay.Item("ColError", GrdDisplay.Rows(intRow).Index).Value = strError
-                    CheckUnchekItem(intRow)
+                    CheckUncheckItem(intRow)
                     bIsAnyError = True
                 End If
             Next

@@ -515,11 +515,11 @@ Public Class ObvezaXLImpSet
         ' "0 AS ColColumnNumber" adds the editable third column, default 0, which means the field
         ' is not mapped. Grid column 0 is the field code, column 1 is the name and column 2 is the
         ' column number.
-        Dim dtUFMonFieldM02 As DataTable = _dbHelperYear.ExecuteDataTable("Select Distinct Col99, Col98, 0 AS ColColumnNumber From WaM35 Where " & _UFTypeT51 & "")
-        Dim dtUFMonFieldM03 As DataTable = _dbHelperYear.ExecuteDataTable("Select Distinct Col99, Col98, 0 AS ColColumnNumber From WaM35 Where " & _UFTypeT52 & "")
+        Dim dtUFHeaderFields As DataTable = _dbHelperYear.ExecuteDataTable("Select Distinct Col99, Col98, 0 AS ColColumnNumber From WaM35 Where " & _UFTypeT51 & "")
+        Dim dtUFMiddleFields As DataTable = _dbHelperYear.ExecuteDataTable("Select Distinct Col99, Col98, 0 AS ColColumnNumber From WaM35 Where " & _UFTypeT52 & "")
 
-        GrdUFHeader.DataSource = dtUFMonFieldM02
-        GrdUFMiddle.DataSource = dtUFMonFieldM03
+        GrdUFHeader.DataSource = dtUFHeaderFields
+        GrdUFMiddle.DataSource = dtUFMiddleFields
 
         If GrdUFHeader.DataSource IsNot Nothing Then
             GrdUFHeader.Columns(0).Visible = False
