@@ -40,8 +40,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                 ' #RecID# in the callback address is replaced by the row's record ID, and the
                 ' client's QueryString collection is sent as the POST body. A failed request
                 ' throws a WebException out of this function.
-                Dim response3 As [Byte]() = wClient.UploadValues(_APIToCallBack.Replace("#RecID#", GrdDisplay("ColRecordID", GrdDisplay.Rows(iRow).Index).Value), "POST", wClient.QueryString)
-                Dim result As String = System.Text.Encoding.UTF8.GetString(response3)
+                wClient.UploadValues(_APIToCallBack.Replace("#RecID#", GrdDisplay("ColRecordID", GrdDisplay.Rows(iRow).Index).Value), "POST", wClient.QueryString)
 
                 Return True
                 End Using
@@ -136,7 +135,6 @@ Partial Public Class ObvezaImportEntryFromExcel
 
         Dim dbPara As New RenraVo.DataAccess.DBParameterCollection
 
-        Dim sEnt As String = ""
         Dim lCol99 As Long
         Dim sWhere As String = ""
         Dim sCol99 As String = String.Empty
@@ -243,7 +241,6 @@ Partial Public Class ObvezaImportEntryFromExcel
 
         Dim dbPara As RenraVo.DataAccess.DBParameterCollection
 
-        Dim sEnt As String = ""
         Dim lCol99 As Long
         Dim sWhere As String = ""
 
@@ -281,7 +278,6 @@ Partial Public Class ObvezaImportEntryFromExcel
     Private Function AddSalesMan(sSalesmanName As String) As String
         Dim dbPara As RenraVo.DataAccess.DBParameterCollection
 
-        Dim sEnt As String = ""
         Dim lCol99 As Long
         Dim sWhere As String = ""
 
@@ -316,9 +312,6 @@ Partial Public Class ObvezaImportEntryFromExcel
     Private Function AddProduct(sProdName As String, sAlias As String, sHSNCode As String, dGSTPer As Double, sHSNCodeCode As String, dGSTCess As Double, dGSTCessQty As Double) As String
         Dim dbPara As RenraVo.DataAccess.DBParameterCollection
 
-        Dim sWareName As String = Nothing
-        Dim sWareCode As String = Nothing
-        Dim sGodownType As String = Nothing
         Dim lCol99 As Long
 
         Dim sWhere As String = ""
@@ -372,16 +365,13 @@ Partial Public Class ObvezaImportEntryFromExcel
     Private Function AddHSNCode(sHSNCode As String, dGSTPer As Double, dCessPer As Double) As String
         Dim dbPara As RenraVo.DataAccess.DBParameterCollection
 
-        Dim sWareName As String = Nothing
-        Dim sWareCode As String = Nothing
-        Dim sGodownType As String = Nothing
         Dim lCol99 As Long
 
         Dim sWhere As String = ""
 
         ' Type 1 uses T-SQL IsNull. The other branch uses Access Val on a concatenated string.
         ' Both make a missing rate compare as 0.
-        If _DatabaseType = 1 Then
+        If _DatabaseType = ObvezaImport.DBaseType.SQLServer Then
             sWhere = "Col98 = '" & (sHSNCode & "").Replace("'", "''") & "' And IsNull( ColCom4, 0 ) = " & dGSTPer & " And IsNull( ColCom5, 0 ) = " & dCessPer & ""
         Else
             sWhere = "Col98 = '" & (sHSNCode & "").Replace("'", "''") & "' And Val( ColCom4 & '' ) = " & dGSTPer & " And Val( ColCom5 & '' ) = " & dCessPer & ""

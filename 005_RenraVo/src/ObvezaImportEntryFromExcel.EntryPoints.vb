@@ -262,10 +262,6 @@ Partial Public Class ObvezaImportEntryFromExcel
             ElseIf e.KeyCode = Keys.P And e.Control Then
                 Dim _PGrid As New PrintGrid
                 _PGrid.PrintGridControl = GrdDisplay
-                Try
-                Catch ex As Exception
-
-                End Try
                 _PGrid.ShowDialog()
             End If
         End If
@@ -286,7 +282,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         Try
             ' DatabaseType 1 puts the year data on SQL Server. For other values the year
             ' connection given by the caller and the existing provider are kept.
-            If _DatabaseType = 1 Then
+            If _DatabaseType = ObvezaImport.DBaseType.SQLServer Then
                 _DateFormat = "yyyy-MM-dd"
                 _YearDBProvider = "System.Data.SqlClient"
                 ' With no year number no year database name can be built, so the form closes.

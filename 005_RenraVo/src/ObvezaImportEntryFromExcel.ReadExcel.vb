@@ -181,7 +181,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         RetColumnNameByIndex(sQuery, dt, xlVouNo, "ColVouNo")
         ' Without a Document Date mapping, the Voucher Date column is read again as the document
         ' date.
-        If Val(xlDocDate) > 0 Then
+        If xlDocDate > 0 Then
             RetColumnNameByIndex(sQuery, dt, xlDocDate, "ColDocDate")
         Else
             RetColumnNameByIndex(sQuery, dt, xlVouDate, "ColDocDate")
@@ -189,7 +189,7 @@ Partial Public Class ObvezaImportEntryFromExcel
 
         RetColumnNameByIndex(sQuery, dt, xlDocNo, "ColDocNo")
         RetColumnNameByIndex(sQuery, dt, xlCashDebit, "ColCashDebit")
-        RetColumnNameByIndex(sQuery, dt, Val(xlRemarks), "ColRemarks")
+        RetColumnNameByIndex(sQuery, dt, xlRemarks, "ColRemarks")
         RetColumnNameByIndex(sQuery, dt, xlPrName, "ColPrName")
         RetColumnNameByIndex(sQuery, dt, xlPrAlias, "ColPrAlias")
         RetColumnNameByIndex(sQuery, dt, xlPrAddress, "ColPrAddress")
@@ -263,21 +263,20 @@ Partial Public Class ObvezaImportEntryFromExcel
         Dim sCriteria As String
         sCriteria = "1 = 1"
         ' When a Voucher Date column is mapped, rows with a blank voucher date are left out.
-        If Val(xlVouDate) > 0 Then
-            Dim dr() As DataRow = dt.Select("ORDINAL_POSITION = " & Val(xlVouDate))
+        If xlVouDate > 0 Then
+            Dim dr() As DataRow = dt.Select("ORDINAL_POSITION = " & xlVouDate)
             sCriteria = "Format(Left([" & dr(0)("COLUMN_NAME") & "],10),'dd/MM/yyyy') <> ''"
         End If
         Dim sSort As String
         ' Sort by the first column unless a voucher date is mapped. The voucher number is then
         ' added as a second key, so rows of one voucher come together.
         sSort = 1
-        If Val(xlVouDate) > 0 Then
-            Dim dr() As DataRow = dt.Select("ORDINAL_POSITION = " & Val(xlVouDate))
+        If xlVouDate > 0 Then
+            Dim dr() As DataRow = dt.Select("ORDINAL_POSITION = " & xlVouDate)
             sSort = "CDate(Left([" & dr(0)("COLUMN_NAME") & "],10))"
         End If
-        If Val(xlVouNo) > 0 Then
-            Dim dr() As DataRow = dt.Select("ORDINAL_POSITION = " & Val(xlVouNo))
-            dr = dt.Select("ORDINAL_POSITION = " & Val(xlVouNo))
+        If xlVouNo > 0 Then
+            Dim dr() As DataRow = dt.Select("ORDINAL_POSITION = " & xlVouNo)
             sSort = sSort & ",[" & dr(0)("COLUMN_NAME") & "]"
         End If
         '--------------------------------------

@@ -9,7 +9,6 @@ Partial Public Class ObvezaImportEntryFromExcel
         Dim strVoucherType As String = String.Empty
         Dim strVoucherCode As String = String.Empty
         Dim strVouDate As String = String.Empty
-        Dim CountHandled As Long
         Dim CountFromGrid As Long
         Dim EntSeq As Integer = 1
         Dim objINComn As clsCommonEntity = Nothing
@@ -60,7 +59,6 @@ Partial Public Class ObvezaImportEntryFromExcel
                     If CountFromGrid = Val(GrdDisplay("ColCount", GrdDisplay.Rows(i).Index).Value) Then
                         'Skip if Multiple Rows Add Same Entry
                     Else
-                        CountHandled = Val(GrdDisplay("ColCount", GrdDisplay.Rows(i).Index).Value)
 
                         objINComn = New clsCommonEntity
                         ' Line sequence restarts at 1 for each voucher and rises by one per saved
@@ -173,7 +171,7 @@ Partial Public Class ObvezaImportEntryFromExcel
                     For i As Integer = 0 To RowCount - 1
                         If GrdDisplay("ColSel", GrdDisplay.Rows(i).Index).Value = "" Then Continue For
                         Using client = New System.Net.WebClient()
-                        Dim response As Object = client.UploadValues(_APIToCallBack.Replace("#RecID#", GrdDisplay("ColRecordID", GrdDisplay.Rows(i).Index).Value), "POST", client.QueryString)
+                        client.UploadValues(_APIToCallBack.Replace("#RecID#", GrdDisplay("ColRecordID", GrdDisplay.Rows(i).Index).Value), "POST", client.QueryString)
                         End Using
                     Next
                 Catch ex As Exception

@@ -17,9 +17,6 @@ Partial Public Class ObvezaImportEntryFromExcel
                 Throw New Exception("No Any Bill Type Selected " & vbNewLine & "Select Bill Type And Try Again")
             End If
 
-            Dim stpWatch As Stopwatch = New Stopwatch()
-            stpWatch.Start()
-
             xlBillTypeLocal = TxtBillTypeLocal.xCodeValue
             xlBillTypeCentral = TxtBillTypeCentral.xCodeValue
             ' An empty grid returns with e.Result untouched and the save button left as it was.
@@ -444,13 +441,6 @@ Partial Public Class ObvezaImportEntryFromExcel
                 ChangeControlValue(TxtBillTypeLocal, "Enabled", False)
                 ChangeControlValue(TxtBillTypeCentral, "Enabled", False)
             End If
-
-            stpWatch.Stop()
-            ' Get the elapsed time as a TimeSpan value.
-            Dim ts As TimeSpan = stpWatch.Elapsed
-
-            ' Format the TimeSpan value.
-            Dim elapsedTime As String = String.Format("{0:00}:{1:00}:{2:00}.{3:00}", ts.Hours, ts.Minutes, ts.Seconds, ts.Milliseconds / 10)
 
             ' An empty result means every selected row passed.
             If bIsAnyError Then
