@@ -68,7 +68,6 @@ Public Class eWayBillHandle
     End Sub
 
     Private Function GetVehicleJson(sVehNo As String) As String
-        Dim jsonString As String = String.Empty
         Dim ewaybill = New eWayBillOnline
         ewaybill.EwayBillNumber = TxteWayBillNo.Text
         ewaybill.eWayUserID = _eWayUserID

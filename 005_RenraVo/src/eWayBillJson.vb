@@ -77,8 +77,6 @@ Public Class eWayBillJson
 
 
     Public Function CreateJSON() As Boolean
-        Dim dateFrom As String = ""
-        Dim dateTo As String = ""
         If _FileSavePath.Trim = "" Then
             Throw New Exception("FileSavePath can't blank")
         End If
@@ -98,8 +96,8 @@ Public Class eWayBillJson
                  "ColTransID", "ColTransDocNo", "ColTransDate", "ColVehicleNo", "ColTaxableAmount", "ColTotProdAmt", "ColTotTaxableAmt", "ColFromStateCode", "ColToStateCode"}
             Dim dtFiltered As DataTable = dtMain.DefaultView.ToTable(True, selectedColumns)
 
-            Dim TotalAmount As Double
-            Dim AmountDiff As Double
+            Dim TaxAmount As Double
+            Dim BillAmount As Double
             Dim jobj As JObject
             Dim child As JObject
 
@@ -179,12 +177,12 @@ Public Class eWayBillJson
 
                 AddStringValue(jobj, "vehicleType", "R")
 
-                TotalAmount = If(IsDBNull(dr("ColCGSTAmount")), 0, dr("ColCGSTAmount")) + If(IsDBNull(dr("ColSGSTAmount")), 0, dr("ColSGSTAmount")) + If(IsDBNull(dr("ColIGSTAmount")), 0, dr("ColIGSTAmount")) + If(IsDBNull(dr("ColCessAmount")), 0, dr("ColCessAmount"))
+                TaxAmount = If(IsDBNull(dr("ColCGSTAmount")), 0, dr("ColCGSTAmount")) + If(IsDBNull(dr("ColSGSTAmount")), 0, dr("ColSGSTAmount")) + If(IsDBNull(dr("ColIGSTAmount")), 0, dr("ColIGSTAmount")) + If(IsDBNull(dr("ColCessAmount")), 0, dr("ColCessAmount"))
 
-                AmountDiff = _DBHelper.ExecuteScalar("SELECT Col94 FROM WaT51 WHERE Col99 = '" & Replace(dr("ColCode") & "", "'", "''") & "'")
+                BillAmount = _DBHelper.ExecuteScalar("SELECT Col94 FROM WaT51 WHERE Col99 = '" & Replace(dr("ColCode") & "", "'", "''") & "'")
 
-                AddDecimalValue(jobj, "OthValue", AmountDiff - (dr("ColTotTaxableAmt") + TotalAmount))
-                AddDecimalValue(jobj, "totInvValue", AmountDiff)
+                AddDecimalValue(jobj, "OthValue", BillAmount - (dr("ColTotTaxableAmt") + TaxAmount))
+                AddDecimalValue(jobj, "totInvValue", BillAmount)
                 Dim dv As New DataView(dtFillterd2)
 
 
@@ -207,12 +205,10 @@ Public Class eWayBillJson
             JsonObject("version") = "1.0.0219"
             JsonObject("billLists") = mainArray
             Dim strText As String = JsonObject.ToString()
-            Dim stpath As String
-            stpath = _FileSavePath
-            If System.IO.File.Exists(stpath) Then
-                System.IO.File.Delete(stpath)
+            If System.IO.File.Exists(_FileSavePath) Then
+                System.IO.File.Delete(_FileSavePath)
             End If
-            Dim fs As New FileStream(stpath, FileMode.OpenOrCreate, FileAccess.Write)
+            Dim fs As New FileStream(_FileSavePath, FileMode.OpenOrCreate, FileAccess.Write)
             Dim sw As New StreamWriter(fs)
             sw.Write(strText)
             sw.Close()
@@ -340,10 +336,7 @@ Public Class eWayBillJson
     End Function
 
     Private Function convertDate(ByVal strDate As String) As String
-        convertDate = ""
         If strDate.Trim = "" Then Return strDate
-        Dim newdate As Date = New Date()
-        newdate = Convert.ToDateTime(strDate)
-        Return newdate.ToString("dd/MM/yyyy")
+        Return Convert.ToDateTime(strDate).ToString("dd/MM/yyyy")
     End Function
 End Class

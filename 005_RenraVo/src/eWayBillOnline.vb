@@ -196,7 +196,6 @@ Imports RenraVo.DataAccess
     'Generate eWay Bill Number.
     Public Function GenerateEWayBill() As String
         'Call web client.
-        Dim strResult As String = String.Empty
         GenerateAuthToken()
 
         'Reading from the json file.
@@ -229,8 +228,6 @@ Imports RenraVo.DataAccess
     Public Function GenerateEWayBill(ByVal JsonString As String) As ModelResponse
         'Call web client.
         Dim objModelResponse As New ModelResponse
-        Dim strExeption As String = String.Empty
-        Dim strResult As String = String.Empty
 
         'Call Generate Auth Token.
         GenerateAuthToken()
@@ -385,11 +382,10 @@ Imports RenraVo.DataAccess
         _ResponseString = Encoding.UTF8.GetString(_RetData)
 
         'Download Pdf As Memory Stream.
-        Dim ibis As New ReadPDF
-        ibis = JsonConvert.DeserializeObject(Of ReadPDF)(_ResponseString)
+        Dim pdfResponse As ReadPDF = JsonConvert.DeserializeObject(Of ReadPDF)(_ResponseString)
 
         'Save Pdf File.
-        File.WriteAllBytes(_DownloadPath, ibis.ByteArray)
+        File.WriteAllBytes(_DownloadPath, pdfResponse.ByteArray)
         Return True
     End Function
 
@@ -418,9 +414,6 @@ Imports RenraVo.DataAccess
     End Function
 
     Public Sub ProcesseWayBill()
-        'Declare variable.
-        Dim blnIsFirstTrip As Boolean = False
-
         'Validate Data.
         If _DatabaseConnectionStringYear.Trim = "" Then Throw New Exception("DatabaseConnectionString can't blank")
 
@@ -472,7 +465,6 @@ Imports RenraVo.DataAccess
                 Call ProcessToUpdate()
             Else
                 'Process To Upload.
-                blnIsFirstTrip = True
                 Call ProcessToUpload()
             End If
         End If
@@ -480,7 +472,7 @@ Imports RenraVo.DataAccess
 
     Private Function ProcessToUpload() As Boolean
         'Declare variable.
-        Dim objModelResponse As New ModelResponse
+        Dim objModelResponse As ModelResponse
         'Process To Upload.
         Try
             'Validating Data,
@@ -716,15 +708,11 @@ Imports RenraVo.DataAccess
     End Function
 
     Private Function convertDate(ByVal strDate As String) As String
-        Dim newDate As String = ""
         If strDate.Trim = "" Then
             Return strDate
         End If
 
-        Dim myDate As DateTime = Nothing
-        myDate = Convert.ToDateTime(strDate)
-        newDate = myDate.ToString("dd/MM/yyyy")
-        Return newDate
+        Return Convert.ToDateTime(strDate).ToString("dd/MM/yyyy")
     End Function
 #End Region
 
