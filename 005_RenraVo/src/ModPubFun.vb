@@ -79,7 +79,7 @@ Module ModPubFun
     Private amountCellStyle As New DataGridViewCellStyle With {.Alignment = DataGridViewContentAlignment.MiddleRight,
                                                                .Format = "N2"}
     Private gridCellStyle As New DataGridViewCellStyle With {.Alignment = DataGridViewContentAlignment.MiddleLeft,
-                            .BackColor = Color.FromArgb(CType(CType(79, Byte), Integer), CType(CType(129, Byte), Integer), CType(CType(189, Byte), Integer)),
+                            .BackColor = Color.FromArgb(79, 129, 189),
                             .Font = New Font("Segoe UI", 10.0!, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte)),
                             .ForeColor = SystemColors.ControlLightLight,
                             .SelectionBackColor = SystemColors.Highlight,
@@ -89,14 +89,14 @@ Module ModPubFun
                             .BackColor = SystemColors.ControlLightLight,
                             .Font = New Font("Segoe UI", 10.0!, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte)),
                             .ForeColor = SystemColors.ControlText,
-                            .SelectionBackColor = Color.FromArgb(CType(CType(155, Byte), Integer), CType(CType(187, Byte), Integer), CType(CType(89, Byte), Integer)),
+                            .SelectionBackColor = Color.FromArgb(155, 187, 89),
                             .SelectionForeColor = SystemColors.HighlightText,
                             .WrapMode = DataGridViewTriState.[False]}
     Private gridCellStyle3 As New DataGridViewCellStyle With {.Alignment = DataGridViewContentAlignment.MiddleLeft,
                             .BackColor = Color.Lavender,
                             .Font = New Font("Segoe UI", 10.0!, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte)),
                             .ForeColor = SystemColors.WindowText,
-                            .SelectionBackColor = Color.FromArgb(CType(CType(155, Byte), Integer), CType(CType(187, Byte), Integer), CType(CType(89, Byte), Integer)),
+                            .SelectionBackColor = Color.FromArgb(155, 187, 89),
                             .SelectionForeColor = SystemColors.HighlightText,
                             .WrapMode = DataGridViewTriState.[True]}
     ''' <summary>
@@ -289,16 +289,13 @@ Module ModPubFun
         Dim WordNumber As String = String.Empty
         Dim withoutDecimalsInteger As Long
         Dim Decimals As Integer
-        Dim tmpValue As Double
-
-        tmpValue = pNum
 
         ' Int floors, so any negative amount, even -0.5, falls below zero and is rejected by the
         ' range check.
-        withoutDecimalsInteger = Int(tmpValue)
+        withoutDecimalsInteger = Int(pNum)
         ' Assigning to Integer rounds the paise, so 12.29 gives 29 even though the Double product
         ' is slightly below 29.
-        Decimals = (tmpValue - withoutDecimalsInteger) * 100
+        Decimals = (pNum - withoutDecimalsInteger) * 100
 
         ' The value should be between 0 And 999,999,999.99
         If withoutDecimalsInteger < 0 Or withoutDecimalsInteger > 999999999 Then
@@ -463,37 +460,36 @@ procError:
     End Function
     Public Function TestPattern(ByVal iString As String, ByVal iPattern As String) As Boolean
         Dim regularexpression As New Regex(iPattern)
-        Dim vPattern As Boolean = regularexpression.IsMatch(iString)
-        Return vPattern
+        Return regularexpression.IsMatch(iString)
     End Function
     ''' <summary>
     ''' Returns the 14 characters as passed plus one check character from the 36-symbol set, so a
     ''' 15-character GSTIN verifies only when it equals this result.
     ''' </summary>
     Public Function CheckGSTN(ByVal GSTN As String) As String
-        Dim CodePointChars As Integer = 2
+        Dim weight As Integer = 2
         Dim sum As Integer = 0
         Dim checkCodePoint As Integer = 0
         Dim factor As Object
         Dim codePoint As Object
-        Dim input_Renamed As String
-        input_Renamed = GSTN.Trim().ToUpper()
+        Dim upperGSTN As String
+        upperGSTN = GSTN.Trim().ToUpper()
         Dim Gstn_Charset As Object
         Gstn_Charset = "0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZ"
         Dim cpLen As Object
         cpLen = Gstn_Charset.length
         Dim i As Integer
         ' Walks from right to left with weights 2, 1, 2, ... starting at the last character.
-        For i = input_Renamed.Length - 1 To 0 Step -1
+        For i = upperGSTN.Length - 1 To 0 Step -1
             codePoint = -1
 
             For j As Integer = 0 To (Gstn_Charset.length - 1)
-                If (Gstn_Charset(j) = input_Renamed(i)) Then
+                If (Gstn_Charset(j) = upperGSTN(i)) Then
                     codePoint = j
                 End If
             Next
-            factor = CodePointChars * codePoint
-            CodePointChars = IIf(CodePointChars = 2, 1, 2)
+            factor = weight * codePoint
+            weight = IIf(weight = 2, 1, 2)
             ' Adds the quotient and the remainder of the weighted value by 36. For 'Z' (35) at
             ' weight 2, 70 gives 1 + 34 = 35, and Floor drops the fraction left by the / division.
             factor = (factor / cpLen) + (factor Mod cpLen)
@@ -554,33 +550,33 @@ procError:
         Dim vPattern As Boolean = False
         ' An empty or Nothing value is valid only when the field is not mandatory.
         If (Not String.IsNullOrEmpty(iString)) And (iString <> "") Then
-            vPattern = IIf(isMandatory, True, True)
+            vPattern = True
             If (iPattern IsNot Nothing) Then
                 Dim regularexpression As New Regex(iPattern)
                 Dim vStringPattern As Boolean = False
                 vStringPattern = regularexpression.IsMatch(iString)
-                vPattern = vPattern And (IIf(vStringPattern, True, False))
+                vPattern = vPattern And vStringPattern
             End If
             ' With isPos, the state-code test replaces the pattern result, and Int32.Parse throws
             ' on text that is not a whole number. "07" and "97" pass, while "38" fails.
             If (isPos) Then
                 Dim stateCode As Boolean = ((Int32.Parse(iString) >= 1) And (Int32.Parse(iString) <= 37))
                 Dim specialCode As Boolean = (Int32.Parse(iString) = 97)
-                vPattern = IIf(((stateCode Or specialCode)), True, False)
+                vPattern = stateCode Or specialCode
             End If
         Else
-            vPattern = IIf(isMandatory, False, True)
+            vPattern = Not isMandatory
         End If
         Return vPattern
     End Function
     Public Function isValidTotalInvValue(ByVal val As Double) As Boolean
         ' The value must be strictly above 250000; exactly 250000 returns False.
-        Return IIf(val > 250000, True, False)
+        Return val > 250000
     End Function
     Public Function validateItcValues(ByVal prvAmt As Double, ByVal curntAmt As Double) As Boolean
         Dim returnVal As Boolean
         If CLng(prvAmt) <> 0 And CLng(curntAmt) <> 0 Then
-            returnVal = IIf((Double.Parse(curntAmt) <= Double.Parse(prvAmt)), True, False)
+            returnVal = Double.Parse(curntAmt) <= Double.Parse(prvAmt)
         End If
         Return returnVal
     End Function
