@@ -45,10 +45,7 @@ Friend Class CommandBuilder
 
 
     Friend Function GetCommand(ByVal commandText As String, ByVal connection As IDbConnection) As IDbCommand
-        Dim command As IDbCommand
-        command = GetCommand(commandText, connection, CommandType.Text)
-
-        Return command
+        Return GetCommand(commandText, connection, CommandType.Text)
     End Function
 
     ''' <summary>
@@ -66,10 +63,7 @@ Friend Class CommandBuilder
     End Function
 
     Friend Function GetCommand(ByVal commandText As String, ByVal connection As IDbConnection, ByVal parameter As DBParameter) As IDbCommand
-        Dim command As IDbCommand
-        command = GetCommand(commandText, connection, parameter, CommandType.Text)
-
-        Return command
+        Return GetCommand(commandText, connection, parameter, CommandType.Text)
     End Function
 
     ''' <summary>
@@ -87,10 +81,7 @@ Friend Class CommandBuilder
     End Function
 
     Friend Function GetCommand(ByVal commandText As String, ByVal connection As IDbConnection, ByVal parameterCollection As DBParameterCollection) As IDbCommand
-        Dim command As IDbCommand
-        command = GetCommand(commandText, connection, parameterCollection, CommandType.Text)
-
-        Return command
+        Return GetCommand(commandText, connection, parameterCollection, CommandType.Text)
     End Function
 
 
@@ -119,9 +110,7 @@ Friend Class CommandBuilder
     ''' Each call returns a new command from the provider factory.
     ''' </summary>
     Private Function GetCommand() As IDbCommand
-        Dim command As IDbCommand
-        command = _assemblyProvider.Factory.CreateCommand()
-        Return command
+        Return _assemblyProvider.Factory.CreateCommand()
     End Function
 
 

@@ -56,40 +56,23 @@ Friend Class DataAdapterManager
 
 
     Friend Function GetDataAdapter(ByVal sqlCommand As String, ByVal connection As IDbConnection, ByVal param As DBParameter, ByVal commandType As CommandType) As DbDataAdapter
-        Dim dataAdapter As DbDataAdapter = Nothing
-
         Dim command As IDbCommand = _commandBuilder.GetCommand(sqlCommand, connection, param, commandType)
-        dataAdapter = Me.GetDataAdapter(command)
-
-        Return dataAdapter
-
+        Return Me.GetDataAdapter(command)
     End Function
 
     Friend Function GetDataAdapter(ByVal sqlCommand As String, ByVal connection As IDbConnection, ByVal paramCollection As DBParameterCollection, ByVal commandType As CommandType) As DbDataAdapter
-        Dim dataAdapter As DbDataAdapter = Nothing
-
         Dim command As IDbCommand = _commandBuilder.GetCommand(sqlCommand, connection, paramCollection, commandType)
-        dataAdapter = Me.GetDataAdapter(command)
-
-        Return dataAdapter
+        Return Me.GetDataAdapter(command)
     End Function
 
 
     Friend Function GetDataAdapter(ByVal sqlCommand As String, ByVal connection As IDbConnection, ByVal paramCollection As DBParameterCollection, ByVal commandType As CommandType, ByVal command As IDbCommand) As DbDataAdapter
-        Dim dataAdapter As DbDataAdapter = Nothing
-
-        dataAdapter = Me.GetDataAdapter(command)
-
-        Return dataAdapter
+        Return Me.GetDataAdapter(command)
     End Function
 
     Friend Function GetDataAdapter(ByVal sqlCommand As String, ByVal connection As IDbConnection, ByVal commandType As CommandType) As DbDataAdapter
-        Dim dataAdapter As DbDataAdapter = Nothing
         Dim command As IDbCommand = _commandBuilder.GetCommand(sqlCommand, connection, commandType)
-        dataAdapter = Me.GetDataAdapter(command)
-
-        Return dataAdapter
-
+        Return Me.GetDataAdapter(command)
     End Function
 
     ''' <summary>
