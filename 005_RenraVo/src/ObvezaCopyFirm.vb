@@ -130,7 +130,7 @@ Public Class ObvezaCopyFirm
             Exit Sub
         Else
             _NewFirmNumber = Val(TxtNewFirmNo.Text)
-            Dim DtFirmNo As DataTable
+            Dim DtYears As DataTable
             Try
                 ' Both the Root registry and the disk must be free of the new number before
                 ' anything is written.
@@ -139,7 +139,7 @@ Public Class ObvezaCopyFirm
                     Exit Sub
                 End If
             Catch ex As Exception
-                e.Result = ex.Message.ToString
+                e.Result = ex.Message
                 Exit Sub
             End Try
 
@@ -167,8 +167,8 @@ Public Class ObvezaCopyFirm
                 _FirmDBHelper = New DBHelper(ConnectionStringFirm, "System.Data.OleDb")
                 ' The row with the highest Col97 gives the year to keep. An empty WaF01 throws
                 ' here, and the catch below removes the copy.
-                DtFirmNo = _FirmDBHelper.ExecuteDataTable("Select * From WaF01 Order By Col97 Desc")
-                _YearNumber = DtFirmNo.Rows(0)("Col99")
+                DtYears = _FirmDBHelper.ExecuteDataTable("Select * From WaF01 Order By Col97 Desc")
+                _YearNumber = DtYears.Rows(0)("Col99")
 
                 ConnectionStringYear = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & _WorkingPath & "\Firm" & _NewFirmNumber & "\Yr" & _YearNumber & "\WinAcc" & _YearNumber & ".mdb;Persist Security Info=False;Jet OLEDB:Database Password=YEAR_DB_PASSWORD"
 
@@ -202,7 +202,7 @@ Public Class ObvezaCopyFirm
                 Catch tx As Exception
 
                 End Try
-                e.Result = ex.Message.ToString
+                e.Result = ex.Message
             End Try
 
         End If
@@ -442,7 +442,6 @@ Public Class ObvezaCopyFirm
 
             For Each file In files
 
-                Dim sourceFile = file.FullName
                 ' The target path is the source path with the source folder swapped for the target
                 ' folder. For example, with source C:\W\Firm1 and target C:\W\Firm9,
                 ' C:\W\Firm1\Yr3\WinAcc3.mdb goes to C:\W\Firm9\Yr3\WinAcc3.mdb.
@@ -532,14 +531,11 @@ Public Class ObvezaCopyFirm
 
     Private Sub DeleteOldDirectory(ByVal path As String)
         Dim DirInfo As New List(Of IO.DirectoryInfo)
-        Dim listofWinacc As New List(Of System.IO.FileInfo)
 
         Dim DirLists = IO.Directory.GetDirectories(path)
         For Each DirList In DirLists
             DirInfo.Add(New IO.DirectoryInfo(DirList))
         Next
-
-        Dim listoffiles As New List(Of String)
 
         For Each y In DirInfo
             ' Only the Yr folder of the kept year and the folders "d" and "g" survive, compared

@@ -131,7 +131,7 @@ Public Class PopupDialog
 
     End Sub
 
-    Private Sub ListDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub PopupDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LblAdd.Visible = ShowAddModify
         LblModify.Visible = ShowAddModify
 

@@ -164,7 +164,7 @@ Public Class PrintGrid
 
     ' The event procedure for the PrintDocument1 PrintPage event. 
     ' Draws the text in the grid onto the printing form/paper.
-    Private Sub pdoc_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
+    Private Sub PrintDocument1_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
 
         ' Font variables for printing the text.
         Dim printFont As New System.Drawing.Font(PrintGridControl.ColumnHeadersDefaultCellStyle.Font, PrintGridControl.ColumnHeadersDefaultCellStyle.Font.Style)
@@ -173,24 +173,20 @@ Public Class PrintGrid
         Dim fontForCell As System.Drawing.Font
         ' Margin variables for the form/paper.
         Dim topMargin As Integer
-        Dim bottomMargin As Integer
+        Dim printableHeight As Integer
         Dim leftMargin As Integer
 
-        Dim rightMargin As Integer
-        Dim noOfRowsCanPrint As Integer
-
-        Dim PrintRectangle As RectangleF
+        Dim printableWidth As Integer
 
         ' Calculate the page height based on the type of paper being used,
         ' the paper orientation and the margins.
         ' Put the page margins into variables.
         With Me.PrintDocument1.DefaultPageSettings
-            ' bottomMargin and rightMargin hold the printable height and width, not edge
-            ' positions. For an 850 x 1100 page with 100 on every side, the height is 1100 - 200 =
+            ' For an 850 x 1100 page with 100 on every side, the printable height is 1100 - 200 =
             ' 900 and the width is 850 - 200 = 650.
-            bottomMargin = .PaperSize.Height - (.Margins.Top + _
+            printableHeight = .PaperSize.Height - (.Margins.Top + _
                                             .Margins.Bottom)
-            rightMargin = .PaperSize.Width - (.Margins.Left + _
+            printableWidth = .PaperSize.Width - (.Margins.Left + _
                                          .Margins.Right)
             leftMargin = .Margins.Left
             topMargin = .Margins.Top
@@ -201,25 +197,10 @@ Public Class PrintGrid
             ' are swapped here. The example page becomes 900 wide and 650 high.
             Dim switchTemp As Integer
 
-            switchTemp = bottomMargin
-            bottomMargin = rightMargin
-            rightMargin = switchTemp
+            switchTemp = printableHeight
+            printableHeight = printableWidth
+            printableWidth = switchTemp
         End If
-
-
-        ' Calculate the number of rows in the DataGridView Control that can be 
-        ' printed on each page based on the height of the DataGridView Control
-        ' and the page height.
-        noOfRowsCanPrint = CInt(bottomMargin / Me.Font.Height)
-
-        PrintRectangle = New RectangleF(leftMargin, topMargin, rightMargin, bottomMargin)
-
-
-        ' The PrintRectangle value determines the area to which the text in the
-        ' DataGridView Control is printed. 
-        ' The StringFormat.LineLimit value ensures that only whole lines are displayed 
-        ' on the page. 
-        Dim LineFormat As New StringFormat(StringFormatFlags.LineLimit)
 
         ' To store the Text required to be printed for a Cell.
         Dim CellText As String = ""
@@ -234,7 +215,7 @@ Public Class PrintGrid
         ' print the title and the print date of the DataGridView Control.
         If TxtTitle.Text <> "" And PrevBreakRow = 0 Then
             ' Print the title.
-            e.Graphics.DrawString(TxtTitle.Text.Trim, printFontTitle, Brushes.MidnightBlue, rightMargin \ 2 - CLng(e.Graphics.MeasureString(TxtTitle.Text.Trim, printFontTitle, 1000).Width) \ 2, CellPtrY)
+            e.Graphics.DrawString(TxtTitle.Text.Trim, printFontTitle, Brushes.MidnightBlue, printableWidth \ 2 - CLng(e.Graphics.MeasureString(TxtTitle.Text.Trim, printFontTitle, 1000).Width) \ 2, CellPtrY)
             ' The title is centred on half the printable width. With a width of 650 and a title
             ' 200 wide, it starts at 325 - 100 = 225. Later content then moves 60 units down.
             CellPtrY += 60
@@ -243,30 +224,30 @@ Public Class PrintGrid
         ' Like the title, the date is drawn only on the first page, where PrevBreakRow is still 0.
         If ChkPrintDate.Checked And PrevBreakRow = 0 Then
             ' Print the Print Date.
-            e.Graphics.DrawString(FormatDateTime(Today, DateFormat.ShortDate).ToString, Me.Font, Brushes.Black, rightMargin - e.Graphics.MeasureString(FormatDateTime(Today, DateFormat.ShortDate).ToString, Me.Font, 1000).Width, CellPtrY)
+            e.Graphics.DrawString(FormatDateTime(Today, DateFormat.ShortDate), Me.Font, Brushes.Black, printableWidth - e.Graphics.MeasureString(FormatDateTime(Today, DateFormat.ShortDate), Me.Font, 1000).Width, CellPtrY)
             CellPtrY += 50
         End If
         If CboPageNo.Text = "Top Right" Then
             ' PageNumber counts from 0, so the first page shows 1.
             e.Graphics.DrawString(CStr(PageNumber + 1), _
-              printFont, System.Drawing.Brushes.Black, rightMargin - e.Graphics.MeasureString(PageNumber.ToString, printFont, 1000).Width, CellPtrY)
+              printFont, System.Drawing.Brushes.Black, printableWidth - e.Graphics.MeasureString(PageNumber.ToString, printFont, 1000).Width, CellPtrY)
 
         ElseIf CboPageNo.Text = "Bottom Right" Then
 
             ' The footer sits 10 units below the printable area: top 100 + height 900 + 10 = 1010
             ' on the example page.
             e.Graphics.DrawString(CStr(PageNumber + 1), _
-           printFont, System.Drawing.Brushes.Black, rightMargin - e.Graphics.MeasureString(PageNumber.ToString, printFont, 1000).Width, topMargin + bottomMargin + 10)
+           printFont, System.Drawing.Brushes.Black, printableWidth - e.Graphics.MeasureString(PageNumber.ToString, printFont, 1000).Width, topMargin + printableHeight + 10)
 
         ElseIf CboPageNo.Text = "Bottom Center" Then
 
             e.Graphics.DrawString(CStr(PageNumber + 1), _
-           printFont, System.Drawing.Brushes.Black, rightMargin \ 2 - CLng(e.Graphics.MeasureString(PageNumber.ToString, printFont, 1000).Width) \ 2, topMargin + bottomMargin + 10)
+           printFont, System.Drawing.Brushes.Black, printableWidth \ 2 - CLng(e.Graphics.MeasureString(PageNumber.ToString, printFont, 1000).Width) \ 2, topMargin + printableHeight + 10)
 
         ElseIf CboPageNo.Text = "Bottom Left" Then
 
             e.Graphics.DrawString(CStr(PageNumber + 1), _
-          printFont, System.Drawing.Brushes.Black, leftMargin, topMargin + bottomMargin + 10)
+          printFont, System.Drawing.Brushes.Black, leftMargin, topMargin + printableHeight + 10)
         End If
 
         ' Print the column headers of the DataGridView control.
@@ -493,7 +474,7 @@ Public Class PrintGrid
             CellPtrY += PrintGridControl.Rows(Row0).Height
             ' The test runs after the row is drawn, so a row that crosses the limit is printed
             ' whole on this page, not split or moved. After the grid's last row no page follows.
-            If CellPtrY > bottomMargin And Row0 < PrintGridControl.RowCount - 1 Then
+            If CellPtrY > printableHeight And Row0 < PrintGridControl.RowCount - 1 Then
                 CellPtrX = Me.PrintDocument1.DefaultPageSettings.Margins.Left
                 CellPtrY = Me.PrintDocument1.DefaultPageSettings.Margins.Top
                 ' PrintPage is raised again while HasMorePages is True, and this field carries the
@@ -524,7 +505,7 @@ Public Class PrintGrid
 
 #Region "Methods"
 
-    Private Sub dlgPrintGrid_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub PrintGrid_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Undoes the AddHandler in Load. The grid outlives this dialog, and a handler left
         ' attached would keep the closed form referenced.
         RemoveHandler _PrintGridControl.DataError, AddressOf HandleGridDataError
@@ -548,7 +529,7 @@ Public Class PrintGrid
         End If
     End Sub
 
-    Private Sub dlgPrintGrid_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub PrintGrid_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The options set by the caller reach the controls that the printing reads.
         ChkSelectedRows.Checked = _PrintSelectedRows
         ChkPrintDate.Checked = _PrintDate

@@ -1,9 +1,7 @@
 <System.Drawing.ToolboxBitmap(GetType(System.Windows.Forms.TextBox))> _
  <System.Diagnostics.DebuggerStepThrough()> Partial Public Class TextBoxEX : Inherits System.Windows.Forms.TextBox
-    Private GlobalReadOnly As Boolean = False
     Private GlobalBackColor As Color = Color.FromKnownColor(KnownColor.Window)
     Dim pLastText As String
-    Private fblnCursorEnter As Boolean
     Public handler As KeyEventHandler
 
     Public Enum InputType As Integer
@@ -295,7 +293,6 @@
     End Sub
 
     Private Sub Txt_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Enter
-        fblnCursorEnter = True
         ' With the caret at the start, masked input fills from the first slot.
         SelectionStart = 0
 
@@ -330,11 +327,11 @@
     Private Sub Txt_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Dim l As Integer
 
-        ' Text1Validate always returns True, so Enter moves on like Tab whenever xAllowEnterKey is
+        ' ValidateText always returns True, so Enter moves on like Tab whenever xAllowEnterKey is
         ' set. SuppressKeyPress stops the Enter character reaching KeyPress and the control.
         If e.KeyCode = Keys.Enter Then
             If Not xAllowEnterKey Then Exit Sub
-            If Text1Validate() Then
+            If ValidateText() Then
                 If pAllowEnterKey Then
                     e.SuppressKeyPress = True
                     SendKeys.Send("{Tab}")
@@ -472,7 +469,6 @@
                     End If
                 End If
         End Select
-        fblnCursorEnter = False
     End Sub
     Private Sub Txt_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
 
@@ -535,15 +531,15 @@
     End Sub
 
     Private Sub Txt_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Validated
-        Text1Validate()
+        ValidateText()
     End Sub
 
     ''' <summary>
     ''' Reformats Text for the current input type. It runs on Enter and again after validation, and
     ''' only ever returns True.
     ''' </summary>
-    Private Function Text1Validate() As Boolean
-        Text1Validate = True
+    Private Function ValidateText() As Boolean
+        ValidateText = True
         If pInputType = InputType.DecimalOnly Then
             If Trim(pNumberFormat) = "" Then
                 Text = Val(Text)
@@ -584,7 +580,6 @@
         Dim stp As Integer
         Dim j As Integer
         Dim tmpYY As String
-        Dim tmpPart As String
         ' Only one leading and one trailing non-digit character are removed, such as a mask char
         ' at either end.
         If Not IsNumeric(Mid(pdtDate, 1, 1)) Then
@@ -635,22 +630,18 @@
             tmpDd = Microsoft.VisualBasic.Left(stDat & "0000", 2)
             tmpMM = "0"
             tmpYY = "0"
-            tmpPart = stDat
         ElseIf Microsoft.VisualBasic.Len(stDat) = 3 Then
             tmpDd = Microsoft.VisualBasic.Left(stDat, 2)
             tmpMM = "0" & Mid(stDat, 3, 1)
             tmpYY = "0"
-            tmpPart = tmpMM
         ElseIf Microsoft.VisualBasic.Len(stDat) = 4 Then
             tmpDd = Microsoft.VisualBasic.Left(stDat, 2)
             tmpMM = Mid(stDat, 3, 2)
             tmpYY = "0"
-            tmpPart = tmpMM
         ElseIf Microsoft.VisualBasic.Len(stDat) >= 5 Then
             tmpDd = Microsoft.VisualBasic.Left(stDat, 2)
             tmpMM = Mid(stDat, 3, 2)
             tmpYY = Mid(stDat, 5, Microsoft.VisualBasic.Len(stDat))
-            tmpPart = tmpMM
         End If
         ' A zero day takes today's day, and a zero or out-of-range month takes today's month. So a
         ' blank mask such as "  /  /    " resolves to today's date.
@@ -668,7 +659,6 @@
                 SetDate = Trim(tmpDd & "/" & tmpMM & "/" & tmpYY)
                 Dim mnt As Date
                 mnt = New Date(Val(tmpYY), Val(tmpMM), 1)
-                tmpPart = Microsoft.VisualBasic.Left(SetDate, 2)
                 ' A day past the end of the chosen month is replaced by today's day, kept within
                 ' the month.
                 If Date.DaysInMonth(mnt.Year, mnt.Month) < Val(Microsoft.VisualBasic.Left(SetDate, 2)) Then
@@ -683,13 +673,11 @@
             SetDate = Trim(tmpDd & "/" & tmpMM & "/" & tmpYY)
             Dim mnt As Date
             mnt = New Date(Val(tmpYY), Val(tmpMM), 1)
-            tmpPart = Microsoft.VisualBasic.Left(SetDate, 2)
             If Date.DaysInMonth(mnt.Year, mnt.Month) < Val(Microsoft.VisualBasic.Left(SetDate, 2)) Then
                 tmpDd = Format(Math.Min(Date.Today.Day, Date.DaysInMonth(mnt.Year, mnt.Month)), "00")
                 SetDate = tmpDd & Microsoft.VisualBasic.Right(SetDate, Microsoft.VisualBasic.Len(SetDate) - 2)
             End If
         Else
-            stDat = Trim(tmpDd & "-" & tmpMM & "-" & tmpYY)
             If Trim(tmpDate) = "" Then
                 SetDate = Format(Today.Date, pDateFormat)
             Else
@@ -699,7 +687,7 @@
     End Function
 #End Region
 
-#Region "T O OverRide funtions"
+#Region "Watermark"
     '------------- Code for to Write Watermark---------------
     '******************************************************
     ' Procedures used to Create the Watermark

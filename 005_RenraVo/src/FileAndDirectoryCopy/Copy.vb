@@ -60,7 +60,7 @@ Public Class Copy
 		End Get
 	End Property
 
-#Region "Public Methods - BeginCopy, CancelCopy"
+#Region "Public Methods - BeginOperation, CancelOperation"
 
 	Public Sub BeginOperation(ByVal sourceDirectoryPath As String, ByVal targetBaseDirectoryPath As String,
 							  ByVal parsingInstructions As DirectoryParsing)
