@@ -1,5 +1,5 @@
-' 005's firm copy (R7: ObvezaCopyFirm as the accounting program calls it) and its directory
-' copy with progress (R13: FileAndDirectoryCopy.Copy).
+' 005's firm copy (ObvezaCopyFirm as the accounting program calls it) and its directory
+' copy with progress (FileAndDirectoryCopy.Copy).
 Imports System.Windows.Forms
 Imports RenraVo.FileAndDirectoryCopy
 

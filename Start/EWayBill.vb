@@ -1,5 +1,5 @@
-' 005's e-way bill verbs: the bulk JSON file (R9, eWayBillJson.CreateJSON) and the online
-' calls (R10, eWayBillOnline) as the accounting program makes them. The service's address is
+' 005's e-way bill verbs: the bulk JSON file (eWayBillJson.CreateJSON) and the online
+' calls (eWayBillOnline) as the accounting program makes them. The service's address is
 ' the setting eWayBillBaseUrl; its licence check refuses, so each online call ends there.
 Imports RenraVo
 

@@ -1,4 +1,4 @@
-' A workbook for 005's import dialog (R1), written by 005's own Export (R5) as the dialog's
+' A workbook for 005's import dialog, written by 005's own Export as the dialog's
 ' "Sample File" and "Export To Excel" write theirs.
 
 Module ImportWorkbook

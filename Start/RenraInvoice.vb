@@ -1,4 +1,4 @@
-' 005's e-invoice models (R11): an invoice made from arguments and written as the JSON the
+' 005's e-invoice models: an invoice made from arguments and written as the JSON the
 ' property names give; replies read into InvResponse and DupRes.
 Imports System.Collections
 Imports System.Globalization

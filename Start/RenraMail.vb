@@ -1,4 +1,4 @@
-' 005's mail verb (R8): ObvezaMail.Send as the accounting program calls it.
+' 005's mail verb: ObvezaMail.Send as the accounting program calls it.
 Module RenraMail
     ' mail key=value...: from, password, to (comma list), cc, bcc, replyto, name (display name),
     ' subject, body (HTML), attach (comma list of files), logo (image file), host, port, ssl.

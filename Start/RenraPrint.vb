@@ -1,4 +1,4 @@
-' 005's grid print (R6): a database table in a grid, handed to the PrintGrid dialog as the
+' 005's grid print: a database table in a grid, handed to the PrintGrid dialog as the
 ' import dialog does on Ctrl+P.
 Imports System.Windows.Forms
 

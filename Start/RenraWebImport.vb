@@ -1,4 +1,4 @@
-' 005's import from web (R2): the import dialog in web mode (ObvezaImportEntryFromExcel.ImportFromAPI)
+' 005's import from web: the import dialog in web mode (ObvezaImportEntryFromExcel.ImportFromAPI)
 ' as the accounting program opens it, given the web shop's order and callback addresses.
 
 Module RenraWebImport

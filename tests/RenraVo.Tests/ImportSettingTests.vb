@@ -74,8 +74,8 @@ Public Class ImportSettingTests
         f.TxtListSetting.handler(list, New KeyEventArgs(key))
     End Sub
 
-    ' R3 from the import dialog's setting picker (F3, F4, choosing, Del), with R12: the input modes
-    ' and the list as the dialogs use them.
+    ' The Excel import setting from the import dialog's setting picker (F3, F4, choosing, Del),
+    ' with the text boxes' input modes and list as the dialogs use them.
     <Fact>
     Public Sub SettingMadeWithF3AndChangedWithF4IsReadBackByTheImportDialogAndDeleted()
         Dim rows = Function() Firm().ExecuteDataTable("Select Col97 From WaM28 Where Col99 = 'IMPXLSET1' Order By Col95").Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()).ToArray()

@@ -7,8 +7,8 @@ Imports NPOI.XSSF.UserModel
 Imports RenraVo.DataAccess
 Imports Kind = RenraVo.ObvezaImport.ImportType
 
-' R1 and R5: the import dialog opened as Start's import verb opens it, on firm 1, year 1 made by
-' db/make.sh, clicked through as an Indian user (en-IN dates) would.
+' The import dialog, with its sample file and Excel export, opened as Start's import verb opens
+' it, on firm 1, year 1 made by db/make.sh, clicked through as an Indian user (en-IN dates) would.
 <Collection("Import dialog")>
 Public Class ImportTests
     Implements IDisposable
