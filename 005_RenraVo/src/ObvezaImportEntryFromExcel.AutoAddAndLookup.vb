@@ -16,7 +16,7 @@ Partial Public Class ObvezaImportEntryFromExcel
         Dim sCityCode As String
         ' Each block below resolves one master kind for the distinct values in the grid and writes
         ' the code back to every grid row. Cities, salesmen, types, categories and areas must run
-        ' before the party block at 110, because that block reads the code columns these loops
+        ' before the party block below, because that block reads the code columns these loops
         ' fill.
         dtFromGrid = CType(GrdDisplay.DataSource, DataTable)
         ' ToTable(True, ...) keeps one row per distinct selection/value pair, so each city is
@@ -198,7 +198,7 @@ Partial Public Class ObvezaImportEntryFromExcel
     End Function
 
     ''' <summary>
-    ''' HSN codes are created first and written to ColHSNCodeCode, because the product block at 211
+    ''' HSN codes are created first and written to ColHSNCodeCode, because the product block after them
     ''' reads that column.
     ''' </summary>
     Private Sub AutoAddProduct()
@@ -278,8 +278,8 @@ Partial Public Class ObvezaImportEntryFromExcel
 
     End Function
     ''' <summary>
-    ''' The filter must use the same three fields as the distinct key at 187. Val is applied as in
-    ''' AutoAddProduct, so the numbers compare alike, e.g. ColGSTPer=18 And ColCessPer=0.
+    ''' The filter must use the same three fields as AutoAddProduct's distinct key, with Val applied
+    ''' as there, so the numbers compare alike, e.g. ColGSTPer=18 And ColCessPer=0.
     ''' </summary>
     Public Function UpdateHSNCodeToGrid(ByVal dt As DataTable, ByVal iRow As Integer) As String
         Dim ColNameSearch As String
