@@ -753,17 +753,17 @@ Imports RenraVo.DataAccess
                     'Declare variable.
                     Dim objJChlid As JObject = New JObject
                     'Add Item Detail.
-                    AddStringValue(objJChlid, "productName", dt.Rows(J).Item("ColProduct") & "".ToString)
-                    AddStringValue(objJChlid, "productDesc", dt.Rows(J).Item("ColDescription") & "".ToString)
-                    AddIntegerValue(objJChlid, "hsnCode", Left(dt.Rows(J).Item("ColHSN") & "".ToString, 4))
-                    AddDecimalValue(objJChlid, "quantity", dt.Rows(J).Item("ColQty") & "".ToString)
-                    AddStringValue(objJChlid, "qtyUnit", If(dt.Rows(J).Item("ColUnit") & "".ToString <> "", Left(dt.Rows(J).Item("ColUnit").ToString, 3), ""))
-                    AddDecimalValue(objJChlid, "cgstRate", dt.Rows(J).Item("ColCGSTPercent") & "".ToString)
-                    AddDecimalValue(objJChlid, "sgstRate", dt.Rows(J).Item("ColSGSTPercent") & "".ToString)
-                    AddDecimalValue(objJChlid, "igstRate", dt.Rows(J).Item("ColIGSTPercent") & "".ToString)
-                    AddDecimalValue(objJChlid, "cessRate", dt.Rows(J).Item("ColGSTCessPercent") & "".ToString)
+                    AddStringValue(objJChlid, "productName", dt.Rows(J).Item("ColProduct") & "")
+                    AddStringValue(objJChlid, "productDesc", dt.Rows(J).Item("ColDescription") & "")
+                    AddIntegerValue(objJChlid, "hsnCode", Left(dt.Rows(J).Item("ColHSN") & "", 4))
+                    AddDecimalValue(objJChlid, "quantity", dt.Rows(J).Item("ColQty") & "")
+                    AddStringValue(objJChlid, "qtyUnit", If(dt.Rows(J).Item("ColUnit") & "" <> "", Left(dt.Rows(J).Item("ColUnit").ToString, 3), ""))
+                    AddDecimalValue(objJChlid, "cgstRate", dt.Rows(J).Item("ColCGSTPercent") & "")
+                    AddDecimalValue(objJChlid, "sgstRate", dt.Rows(J).Item("ColSGSTPercent") & "")
+                    AddDecimalValue(objJChlid, "igstRate", dt.Rows(J).Item("ColIGSTPercent") & "")
+                    AddDecimalValue(objJChlid, "cessRate", dt.Rows(J).Item("ColGSTCessPercent") & "")
                     AddDecimalValue(objJChlid, "cessNonadvol", 0)
-                    AddDecimalValue(objJChlid, "taxableAmount", dt.Rows(J).Item("ColAssValue") & "".ToString)
+                    AddDecimalValue(objJChlid, "taxableAmount", dt.Rows(J).Item("ColAssValue") & "")
                     arrJItemList.Add(objJChlid)
                 Next
 
@@ -782,12 +782,12 @@ Imports RenraVo.DataAccess
                 AddIntegerValue(objJMain, "fromPincode", drItem.Item("ColFromPinCode") & "")
                 AddIntegerValue(objJMain, "actFromStateCode", drItem.Item("ColFromStateCode") & "")
                 AddIntegerValue(objJMain, "fromStateCode", drItem.Item("ColFromStateCode") & "")
-                AddStringValue(objJMain, "toGstin", IIf(drItem.Item("ColToGSTIN") & "".ToString = "", "URP", drItem.Item("ColToGSTIN") & "".ToString))
-                AddStringValue(objJMain, "toTrdName", drItem.Item("ColToOtherPartyName") & "".ToString)
-                AddStringValue(objJMain, "toAddr1", drItem.Item("ColToAddress1") & "".ToString)
-                AddStringValue(objJMain, "toAddr2", drItem.Item("ColToAddress2") & "".ToString)
-                AddStringValue(objJMain, "toPlace", drItem.Item("ColToPlace") & "".ToString)
-                AddIntegerValue(objJMain, "toPincode", drItem.Item("ColToPinCode") & "".ToString)
+                AddStringValue(objJMain, "toGstin", IIf(drItem.Item("ColToGSTIN") & "" = "", "URP", drItem.Item("ColToGSTIN") & ""))
+                AddStringValue(objJMain, "toTrdName", drItem.Item("ColToOtherPartyName") & "")
+                AddStringValue(objJMain, "toAddr1", drItem.Item("ColToAddress1") & "")
+                AddStringValue(objJMain, "toAddr2", drItem.Item("ColToAddress2") & "")
+                AddStringValue(objJMain, "toPlace", drItem.Item("ColToPlace") & "")
+                AddIntegerValue(objJMain, "toPincode", drItem.Item("ColToPinCode") & "")
                 AddIntegerValue(objJMain, "actToStateCode", drItem.Item("ColToStateCode") & "")
                 AddIntegerValue(objJMain, "toStateCode", drItem.Item("ColToStateCode") & "")
                 AddIntegerValue(objJMain, "transactionType", 1)
@@ -799,28 +799,28 @@ Imports RenraVo.DataAccess
 
                 'Set other column.
                 AddDecimalValue(objJMain, "totInvValue", dblBillTotalAmound)
-                AddDecimalValue(objJMain, "totalValue", drItem.Item("ColTotTaxableAmt") & "".ToString)
+                AddDecimalValue(objJMain, "totalValue", drItem.Item("ColTotTaxableAmt") & "")
                 AddDecimalValue(objJMain, "cgstValue", drItem.Item("ColCGSTAmount") & "")
-                AddDecimalValue(objJMain, "sgstValue", drItem.Item("ColSGSTAmount") & "".ToString)
-                AddDecimalValue(objJMain, "igstValue", drItem.Item("ColIGSTAmount") & "".ToString)
-                AddDecimalValue(objJMain, "cessValue", drItem.Item("ColCessAmount") & "".ToString)
+                AddDecimalValue(objJMain, "sgstValue", drItem.Item("ColSGSTAmount") & "")
+                AddDecimalValue(objJMain, "igstValue", drItem.Item("ColIGSTAmount") & "")
+                AddDecimalValue(objJMain, "cessValue", drItem.Item("ColCessAmount") & "")
                 AddDecimalValue(objJMain, "cessNonAdvolValue", 0)
-                AddStringValue(objJMain, "transporterId", drItem.Item("ColTransID") & "".ToString)
-                AddStringValue(objJMain, "transporterName", drItem.Item("ColTransName") & "".ToString)
-                AddStringValue(objJMain, "transDocNo", drItem.Item("ColTransDocNo") & "".ToString)
+                AddStringValue(objJMain, "transporterId", drItem.Item("ColTransID") & "")
+                AddStringValue(objJMain, "transporterName", drItem.Item("ColTransName") & "")
+                AddStringValue(objJMain, "transDocNo", drItem.Item("ColTransDocNo") & "")
 
                 'Set Movement List.
                 If drItem.Item("ColVehicleNo") & "" = "" Then
                     AddStringValue(objJMain, "transMode", "")
                 Else
-                    AddStringValue(objJMain, "transMode", getTransMode(drItem.Item("ColTransMode") & "".ToString))
+                    AddStringValue(objJMain, "transMode", getTransMode(drItem.Item("ColTransMode") & ""))
                 End If
 
-                AddDecimalValue(objJMain, "transDistance", drItem.Item("ColDistancelevelKm") & "".ToString)
-                AddStringValue(objJMain, "transDocDate", convertDate(drItem.Item("ColTransDate") & "".ToString))
+                AddDecimalValue(objJMain, "transDistance", drItem.Item("ColDistancelevelKm") & "")
+                AddStringValue(objJMain, "transDocDate", convertDate(drItem.Item("ColTransDate") & ""))
 
-                If (drItem.Item("ColTransMode") & "".ToString = "Road") Then
-                    AddStringValue(objJMain, "vehicleNo", drItem.Item("ColVehicleNo") & "".ToString)
+                If (drItem.Item("ColTransMode") & "" = "Road") Then
+                    AddStringValue(objJMain, "vehicleNo", drItem.Item("ColVehicleNo") & "")
                 Else
                     AddStringValue(objJMain, "vehicleNo", "")
                 End If
