@@ -12,12 +12,12 @@ Public Class EntEntry
     ''' String properties start as Nothing, not as an empty string, so readers must handle Nothing
     ''' for any field that was never set.
     ''' </summary>
-    Private _RecordID As [String]
-    Public Property RecordID() As [String]
+    Private _RecordID As String
+    Public Property RecordID() As String
         Get
             Return _RecordID
         End Get
-        Set(value As [String])
+        Set(value As String)
             _RecordID = value
         End Set
     End Property
@@ -25,151 +25,151 @@ Public Class EntEntry
     ''' Dates are held as text and no format is enforced here, so whoever parses VoucherDate or
     ''' DocumentDate must agree on the format with whoever sets them.
     ''' </summary>
-    Private _VoucherDate As [String]
-    Public Property VoucherDate() As [String]
+    Private _VoucherDate As String
+    Public Property VoucherDate() As String
         Get
             Return _VoucherDate
         End Get
-        Set(value As [String])
+        Set(value As String)
             ' VB names are case-insensitive, so Value here is the same setter parameter as value.
             _VoucherDate = Value
         End Set
     End Property
-    Private _VoucherNo As [String]
-    Public Property VoucherNo() As [String]
+    Private _VoucherNo As String
+    Public Property VoucherNo() As String
         Get
             Return _VoucherNo
         End Get
-        Set(value As [String])
+        Set(value As String)
             _VoucherNo = Value
         End Set
     End Property
-    Private _DocumentDate As [String]
-    Public Property DocumentDate() As [String]
+    Private _DocumentDate As String
+    Public Property DocumentDate() As String
         Get
             Return _DocumentDate
         End Get
-        Set(value As [String])
+        Set(value As String)
             _DocumentDate = Value
         End Set
     End Property
-    Private _DocumentNo As [String]
-    Public Property DocumentNo() As [String]
+    Private _DocumentNo As String
+    Public Property DocumentNo() As String
         Get
             Return _DocumentNo
         End Get
-        Set(value As [String])
+        Set(value As String)
             _DocumentNo = Value
         End Set
     End Property
-    Private _CashDebit As [String]
-    Public Property CashDebit() As [String]
+    Private _CashDebit As String
+    Public Property CashDebit() As String
         Get
             Return _CashDebit
         End Get
-        Set(value As [String])
+        Set(value As String)
             _CashDebit = Value
         End Set
     End Property
-    Private _Remark As [String]
-    Public Property Remark() As [String]
+    Private _Remark As String
+    Public Property Remark() As String
         Get
             Return _Remark
         End Get
-        Set(value As [String])
+        Set(value As String)
             _Remark = Value
         End Set
     End Property
-    Private _PartyName As [String]
-    Public Property PartyName() As [String]
+    Private _PartyName As String
+    Public Property PartyName() As String
         Get
             Return _PartyName
         End Get
-        Set(value As [String])
+        Set(value As String)
             _PartyName = Value
         End Set
     End Property
-    Private _PartyAlias As [String]
-    Public Property PartyAlias() As [String]
+    Private _PartyAlias As String
+    Public Property PartyAlias() As String
         Get
             Return _PartyAlias
         End Get
-        Set(value As [String])
+        Set(value As String)
             _PartyAlias = Value
         End Set
     End Property
-    Private _Address As [String]
-    Public Property Address() As [String]
+    Private _Address As String
+    Public Property Address() As String
         Get
             Return _Address
         End Get
-        Set(value As [String])
+        Set(value As String)
             _Address = Value
         End Set
     End Property
-    Private _City As [String]
-    Public Property City() As [String]
+    Private _City As String
+    Public Property City() As String
         Get
             Return _City
         End Get
-        Set(value As [String])
+        Set(value As String)
             _City = Value
         End Set
     End Property
-    Private _Area As [String]
-    Public Property Area() As [String]
+    Private _Area As String
+    Public Property Area() As String
         Get
             Return _Area
         End Get
-        Set(value As [String])
+        Set(value As String)
             _Area = Value
         End Set
     End Property
-    Private _MobileNo As [String]
-    Public Property MobileNo() As [String]
+    Private _MobileNo As String
+    Public Property MobileNo() As String
         Get
             Return _MobileNo
         End Get
-        Set(value As [String])
+        Set(value As String)
             _MobileNo = Value
         End Set
     End Property
     ''' <summary>
     ''' The GSTIN is kept as given, with no length or format check.
     ''' </summary>
-    Private _GSTIN As [String]
-    Public Property GSTIN() As [String]
+    Private _GSTIN As String
+    Public Property GSTIN() As String
         Get
             Return _GSTIN
         End Get
-        Set(value As [String])
+        Set(value As String)
             _GSTIN = Value
         End Set
     End Property
-    Private _ProductName As [String]
-    Public Property ProductName() As [String]
+    Private _ProductName As String
+    Public Property ProductName() As String
         Get
             Return _ProductName
         End Get
-        Set(value As [String])
+        Set(value As String)
             _ProductName = Value
         End Set
     End Property
-    Private _ProductAlias As [String]
-    Public Property ProductAlias() As [String]
+    Private _ProductAlias As String
+    Public Property ProductAlias() As String
         Get
             Return _ProductAlias
         End Get
-        Set(value As [String])
+        Set(value As String)
             _ProductAlias = Value
         End Set
     End Property
-    Private _HSNCode As [String]
-    Public Property HSNCode() As [String]
+    Private _HSNCode As String
+    Public Property HSNCode() As String
         Get
             Return _HSNCode
         End Get
-        Set(value As [String])
+        Set(value As String)
             _HSNCode = Value
         End Set
     End Property
@@ -275,39 +275,39 @@ Public Class EntEntry
             _AssessableAmount = Value
         End Set
     End Property
-    Private _PartySalesman As [String]
-    Public Property PartySalesman() As [String]
+    Private _PartySalesman As String
+    Public Property PartySalesman() As String
         Get
             Return _PartySalesman
         End Get
-        Set(value As [String])
+        Set(value As String)
             _PartySalesman = Value
         End Set
     End Property
-    Private _PartyType As [String]
-    Public Property PartyType() As [String]
+    Private _PartyType As String
+    Public Property PartyType() As String
         Get
             Return _PartyType
         End Get
-        Set(value As [String])
+        Set(value As String)
             _PartyType = Value
         End Set
     End Property
-    Private _PartyCategory As [String]
-    Public Property PartyCategory() As [String]
+    Private _PartyCategory As String
+    Public Property PartyCategory() As String
         Get
             Return _PartyCategory
         End Get
-        Set(value As [String])
+        Set(value As String)
             _PartyCategory = Value
         End Set
     End Property
-    Private _ProductRemark As [String]
-    Public Property ProductRemark() As [String]
+    Private _ProductRemark As String
+    Public Property ProductRemark() As String
         Get
             Return _ProductRemark
         End Get
-        Set(value As [String])
+        Set(value As String)
             _ProductRemark = Value
         End Set
     End Property
@@ -323,12 +323,12 @@ Public Class EntEntry
             _IsCOD = Value
         End Set
     End Property
-    Private _ReceiptType As [String]
-    Public Property ReceiptType() As [String]
+    Private _ReceiptType As String
+    Public Property ReceiptType() As String
         Get
             Return _ReceiptType
         End Get
-        Set(value As [String])
+        Set(value As String)
             _ReceiptType = Value
         End Set
     End Property
@@ -344,12 +344,12 @@ Public Class EntEntry
             _ReceiptAmount = Value
         End Set
     End Property
-    Private _ReceiptRemark As [String]
-    Public Property ReceiptRemark() As [String]
+    Private _ReceiptRemark As String
+    Public Property ReceiptRemark() As String
         Get
             Return _ReceiptRemark
         End Get
-        Set(value As [String])
+        Set(value As String)
             _ReceiptRemark = Value
         End Set
     End Property
