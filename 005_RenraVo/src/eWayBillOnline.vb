@@ -616,7 +616,7 @@ Imports RenraVo.DataAccess
 
 #End Region
 
-#Region "Data Reader for Data Table"
+#Region "JSON Values"
     Private Sub AddDecimalValue(ByRef jobj As JObject, ByVal ItmName As String, ByVal valToAdd As String)
         Dim tmpValue As String = Nothing
         If valToAdd = "" Then valToAdd = "0"
@@ -638,7 +638,7 @@ Imports RenraVo.DataAccess
     End Sub
 #End Region
 
-#Region "Validation Function"
+#Region "Codes And Dates For The Service"
     Private Function getSupplySubType(ByVal subSupplyType As String) As Integer
         Dim mySubSupplyType As Integer = 0
         If subSupplyType <> "" Then
