@@ -198,8 +198,8 @@ Partial Public Class ObvezaImportEntryFromExcel
     End Function
 
     ''' <summary>
-    ''' HSN codes are created first and written to ColHSNCodeCode, because the product block after them
-    ''' reads that column.
+    ''' HSN codes are created first and written to ColHSNCodeCode, because the product block after
+    ''' them reads that column.
     ''' </summary>
     Private Sub AutoAddProduct()
         Dim sColName() As String = {"ColSel", "ColHSNCode", "ColGSTPer", "ColCessPer"}
