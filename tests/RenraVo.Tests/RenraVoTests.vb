@@ -5,7 +5,7 @@ Imports RenraVo.Wait
 Public Class RenraVoTests
 
     <Fact>
-    Public Sub WaitWindowRunsTheWorkerOffTheUiThreadAndReturnsItsResult()
+    Public Sub WaitWindowRunsTheWorkerOnTheThreadOfTheControlsAndReturnsItsResult()
         Dim uiThread As Integer = Thread.CurrentThread.ManagedThreadId
         Dim result As Object = WaitWindow.Show(
             Sub(sender, e)
@@ -13,7 +13,7 @@ Public Class RenraVoTests
                 e.Window.Max = 100
                 e.Window.Percent = 50
                 e.Window.Message = "Half way"
-                e.Result = Thread.CurrentThread.ManagedThreadId <> uiThread
+                e.Result = Thread.CurrentThread.ManagedThreadId = uiThread
             End Sub, "Testing")
         Assert.Equal(True, result)
     End Sub

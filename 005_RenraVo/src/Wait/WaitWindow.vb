@@ -1,8 +1,8 @@
 Namespace Wait
 
 ''' <summary>
-''' A small modal window that shows a message and a progress bar while a worker runs off the UI
-''' thread. The worker reports through e.Window and answers through e.Result.
+''' A small modal window that shows a message and a progress bar while a worker runs. The worker
+''' reports through e.Window and answers through e.Result.
 ''' </summary>
 Public Class WaitWindow
 
@@ -13,29 +13,28 @@ Public Class WaitWindow
     End Sub
 
     ''' <summary>
-    ''' Runs worker(window, e) on a background thread while the window is shown, and returns
-    ''' e.Result once the worker ends. An exception from the worker is thrown again here.
+    ''' Runs worker(window, e) from the window's own message loop once it is shown, and returns
+    ''' e.Result once the worker ends. An exception from the worker is thrown again here. The
+    ''' worker reads and writes the caller's controls, so it runs on their thread: Mono's forms,
+    ''' unlike Windows', are not safe to touch from another thread.
     ''' </summary>
     Public Shared Function Show(ByVal worker As EventHandler(Of WaitWindowEventArgs), Optional ByVal message As String = "Please Wait.....") As Object
         Dim window As New WaitWindow(message)
         Dim e As New WaitWindowEventArgs(window)
         Dim failure As Exception = Nothing
         AddHandler window._form.Shown,
-            Sub()
-                Dim t As New Threading.Thread(
-                    Sub()
-                        Try
-                            worker(window, e)
-                        Catch ex As Exception
-                            failure = ex
-                        End Try
-                        ' DialogResult ends the dialog also when it is not the active form, where Mono
-                        ' ignores Close while another modal form (the caller's) is active.
-                        window.OnForm(Sub() window._form.DialogResult = DialogResult.OK)
-                    End Sub)
-                t.IsBackground = True
-                t.Start()
-            End Sub
+            Sub() window._form.BeginInvoke(New MethodInvoker(
+                Sub()
+                    window._form.Refresh()
+                    Try
+                        worker(window, e)
+                    Catch ex As Exception
+                        failure = ex
+                    End Try
+                    ' DialogResult ends the dialog also when it is not the active form, where Mono
+                    ' ignores Close while another modal form (the caller's) is active.
+                    window._form.DialogResult = DialogResult.OK
+                End Sub))
         window._form.ShowDialog()
         window._form.Dispose()
         If failure IsNot Nothing Then
@@ -69,14 +68,11 @@ Public Class WaitWindow
     End Property
 
     ''' <summary>
-    ''' Runs the change on the UI thread, queued in order, when called from the worker.
+    ''' Applies the change and paints it at once, since the worker holds the message loop.
     ''' </summary>
     Private Sub OnForm(ByVal change As MethodInvoker)
-        If _form.InvokeRequired Then
-            _form.BeginInvoke(change)
-        Else
-            change()
-        End If
+        change()
+        _form.Update()
     End Sub
 
     Private Class WaitForm
